@@ -371,7 +371,7 @@ Public Class clsDxfConv
 
 End Class
 
-    Private Structure getarcData
+    Public Structure threePntData
         Dim cx As Double
         Dim cy As Double
         Dim sa As Double

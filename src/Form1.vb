@@ -491,7 +491,7 @@ Public Class Form1
     Private Sub fileOpen()
         Dim OpenFileDialog1 As New System.Windows.Forms.OpenFileDialog
         Dim strFilePath As String
-        Dim fileClass As New testDelegate.IndexClass
+        Dim fileClass As New fileOperate.clsFileOperate
         Dim inputName As String = GetSetting(regName, "Path", "inputName")
         Dim myFiler As New fileOperate.clsFileOperate
         Dim lineCount As Short = 0
@@ -553,7 +553,7 @@ Public Class Form1
         Dim strFilePath As String
         Dim outName As String = GetSetting(regName, "Path", "outName")
         Dim myFiler As New fileOperate.clsFileOperate
-        Dim fileClass As New testDelegate.IndexClass
+        Dim fileClass As New fileOperate.clsFileOperate
 
         If outName = "" Then
             OpenFileDialog1.InitialDirectory = _
@@ -583,7 +583,7 @@ Public Class Form1
         Dim outName As String = GetSetting(regName, "Path", "outName")
 
         Dim myFiler As New fileOperate.clsFileOperate
-        Dim fileClass As New testDelegate.IndexClass
+        Dim fileClass As New fileOperate.clsFileOperate
 
         If outName = "" Then
             OpenFileDialog1.InitialDirectory = _
@@ -869,9 +869,9 @@ Public Class Form1
         Dim RespMessage As MsgBoxResult
 
         If ec > 0 Then
-            Response = MsgBox("編集中ですが終了しますか？", MsgBoxStyle.OkCancel, "確認")
+            Response = "編集中ですが終了しますか？"
         Else
-            Response = MsgBox("終了しますか？", MsgBoxStyle.OkCancel, "確認")
+            Response = "終了しますか？"
         End If
         Title = "確認"
         Style = vbYesNo + vbDefaultButton2

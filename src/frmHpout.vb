@@ -1,0 +1,3 @@
+Public Class frmHpout
+    Inherits System.Windows.Forms.Form
+End Class

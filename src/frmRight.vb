@@ -1,0 +1,3 @@
+Public Class frmRight
+    Inherits System.Windows.Forms.Form
+End Class

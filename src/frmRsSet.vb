@@ -1,0 +1,3 @@
+Public Class frmRsSet
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class misLead
+    Inherits System.Windows.Forms.Form
+End Class

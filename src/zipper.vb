@@ -1,0 +1,3 @@
+Public Class zipper
+    Inherits System.Windows.Forms.Form
+End Class
