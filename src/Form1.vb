@@ -714,10 +714,10 @@ Public Class Form1
     End Structure
     Structure getzipContents
         Dim fl As Short     '要素の数
-        Dim fx As Short     '生成要素の端点上
-        Dim fy As Short     '生成要素の端点上
-        Dim gx As Short     '生成要素の端点下
-        Dim gy As Short     '生成要素の端点下
+        Dim fx As Double    '生成要素の端点上
+        Dim fy As Double    '生成要素の端点上
+        Dim gx As Double    '生成要素の端点下
+        Dim gy As Double    '生成要素の端点下
         Dim sx As Short     '両端要素１の選択された端点上
         Dim sy As Short     '両端要素１の選択された端点上
         Dim tx As Short     '両端要素１の選択された端点下
