@@ -46,7 +46,8 @@ Public Class HpglTest
         Dim path As String = System.IO.Path.GetTempFileName()
         Dim f As New Form1
         onDialog(Sub()
-                     Dim d As frmHpout = Application.OpenForms.OfType(Of frmHpout)().First()
+                     Dim d As frmHpout = Application.OpenForms.OfType(Of frmHpout)().FirstOrDefault()
+                     If d Is Nothing Then Exit Sub
                      d.hpFileWrite(path)
                      d.Close()
                  End Sub)
