@@ -544,7 +544,7 @@ Public Class Form1
 
 
         dammy.zeroModi()
-        writeGraph(0, 0)
+        graphicFit()                    '前の図面の拡大・スクロールを戻して全体を表示
         StatusBar1.Text = "作業を選択してください"
 
     End Sub

@@ -257,7 +257,7 @@ Module commonCalc
             Return ansAng
         End Function
 
-        '矩形サーチを行う（完成するまで使わない）
+        '矩形サーチを行う（弧）
         Public Function rectangSearchA(ByVal centPointX As Double, ByVal cetPointY As Double, ByVal radVal As Double, ByVal stAng As Double, ByVal enAng As String) As rectPoint
             Dim i As Short
             Dim j As Short
@@ -272,26 +272,26 @@ Module commonCalc
                 sdat(i).ex = False
             Next
 
-            '極座標（円を形成する時の極座標に掛かる点）
+            '極座標（円を形成する時の極座標に掛かる点）。0 度をまたぐ弧（sa < 0）は負の角度側の極も見る
             If dxfElem(ec).sa < 0.0R And dxfElem(ec).ea >= 0 Then
                 sdat(0).ex = True
                 sdat(0).x = dxfElem(ec).cx + dxfElem(ec).ra
                 sdat(0).y = dxfElem(ec).cy
             End If
 
-            If dxfElem(ec).sa < pi / 2.0R And dxfElem(ec).ea >= pi / 2.0R Then
+            If dxfElem(ec).sa < pi / 2.0R And dxfElem(ec).ea >= pi / 2.0R Or dxfElem(ec).sa < pi / 2.0R - pi * 2 Then
                 sdat(1).ex = True
                 sdat(1).x = dxfElem(ec).cx
                 sdat(1).y = dxfElem(ec).cy + dxfElem(ec).ra
             End If
 
-            If dxfElem(ec).sa < pi And dxfElem(ec).ea >= pi Then
+            If dxfElem(ec).sa < pi And dxfElem(ec).ea >= pi Or dxfElem(ec).sa < -pi Then
                 sdat(2).ex = True
                 sdat(2).x = dxfElem(ec).cx - dxfElem(ec).ra
                 sdat(2).y = dxfElem(ec).cy
             End If
 
-            If dxfElem(ec).sa < (pi * 2) - (pi / 2.0R) And dxfElem(ec).ea >= (pi * 2) - (pi / 2.0R) Then
+            If dxfElem(ec).sa < (pi * 2) - (pi / 2.0R) And dxfElem(ec).ea >= (pi * 2) - (pi / 2.0R) Or dxfElem(ec).sa < -pi / 2.0R Then
                 sdat(3).ex = True
                 sdat(3).x = dxfElem(ec).cx
                 sdat(3).y = dxfElem(ec).cy - dxfElem(ec).ra
