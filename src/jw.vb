@@ -85,8 +85,8 @@ Module jw
                                     sa += Val(w(7))
                                     ea += Val(w(7))
                                 End If
-                                sa = (sa Mod 360 + 360) Mod 360 * pi / 180
-                                ea = (ea Mod 360 + 360) Mod 360 * pi / 180
+                                sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
+                                ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
                                 '0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
                                 If sa > ea Then sa -= pi * 2
                                 dxfElem(ec).sa = sa
