@@ -11,7 +11,6 @@ Module jw
     Public Class clsJw
         'JWC_TEMP.TXT を dxfElem（文字は letterCont）に読み込み、ec と le を設定する
         Public Sub readJw(ByVal myfileName As String)
-            Dim calc As New commonCalc.clsCommonCalc
             Dim fileReader As StreamReader
             Dim buf As String
             Dim w() As String
@@ -20,7 +19,7 @@ Module jw
             Dim curLa As String = ""    '現在のレイヤ
             Dim sa As Double
             Dim ea As Double
-            Dim rect As rectPoint
+            Dim elm As dxfData
 
             dxfElem = Nothing
             letterCont = Nothing
@@ -49,69 +48,82 @@ Module jw
                         letterCont(le).st = Regex.Match(buf, "^\s*ch(\s+\S+){4}\s(.*)$").Groups(2).Value
                         le += 1
                     ElseIf (w(0) = "pt" And w.Length > 2) Or (w(0) = "ci" And w.Length > 3) Or (IsNumeric(w(0)) And w.Length > 3) Then
-                        ReDim Preserve dxfElem(ec)
-                        dxfElem(ec).gr = 0
-                        dxfElem(ec).sc = 0
-                        dxfElem(ec).se = False
-                        dxfElem(ec).co = curCo
-                        dxfElem(ec).va = curVa
-                        dxfElem(ec).la = curLa
+                        elm = New dxfData
+                        elm.co = curCo
+                        elm.va = curVa
+                        elm.la = curLa
                         If w(0) = "pt" Then
                             '点
-                            dxfElem(ec).fi = 0
-                            dxfElem(ec).sx = Val(w(1))
-                            dxfElem(ec).sy = Val(w(2))
-                            dxfElem(ec).ex = dxfElem(ec).sx
-                            dxfElem(ec).ey = dxfElem(ec).sy
-                            rect = calc.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+                            elm.fi = 0
+                            elm.sx = Val(w(1))
+                            elm.sy = Val(w(2))
+                            elm.ex = elm.sx
+                            elm.ey = elm.sy
                         ElseIf w(0) <> "ci" Then
                             '線分
-                            dxfElem(ec).fi = 1
-                            dxfElem(ec).sx = Val(w(0))
-                            dxfElem(ec).sy = Val(w(1))
-                            dxfElem(ec).ex = Val(w(2))
-                            dxfElem(ec).ey = Val(w(3))
-                            rect = calc.rectangSearchL(dxfElem(ec).sx, dxfElem(ec).sy, dxfElem(ec).ex, dxfElem(ec).ey)
+                            elm.fi = 1
+                            elm.sx = Val(w(0))
+                            elm.sy = Val(w(1))
+                            elm.ex = Val(w(2))
+                            elm.ey = Val(w(3))
                         Else
-                            dxfElem(ec).cx = Val(w(1))
-                            dxfElem(ec).cy = Val(w(2))
-                            dxfElem(ec).ra = Val(w(3))
+                            elm.cx = Val(w(1))
+                            elm.cy = Val(w(2))
+                            elm.ra = Val(w(3))
                             If w.Length > 5 Then
                                 '弧（開始角 終了角 扁平率 傾き、度）。傾きは角度に足す
-                                dxfElem(ec).fi = 2
+                                elm.fi = 2
                                 sa = Val(w(4))
                                 ea = Val(w(5))
                                 If w.Length > 7 Then
                                     sa += Val(w(7))
                                     ea += Val(w(7))
                                 End If
-                                sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
-                                ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
+                                elm.sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
+                                elm.ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
                                 '0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
-                                If sa > ea Then sa -= pi * 2
-                                dxfElem(ec).sa = sa
-                                dxfElem(ec).ea = ea
-                                dxfElem(ec).sx = dxfElem(ec).cx + dxfElem(ec).ra * Math.Cos(sa)
-                                dxfElem(ec).sy = dxfElem(ec).cy + dxfElem(ec).ra * Math.Sin(sa)
-                                dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra * Math.Cos(ea)
-                                dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra * Math.Sin(ea)
-                                rect = calc.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, sa, ea)
+                                If elm.sa > elm.ea Then elm.sa -= pi * 2
+                                elm.sx = elm.cx + elm.ra * Math.Cos(elm.sa)
+                                elm.sy = elm.cy + elm.ra * Math.Sin(elm.sa)
+                                elm.ex = elm.cx + elm.ra * Math.Cos(elm.ea)
+                                elm.ey = elm.cy + elm.ra * Math.Sin(elm.ea)
                             Else
-                                '円
-                                dxfElem(ec).fi = 3
-                                rect = calc.rectangSearchC(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra)
+                                '円（0 から 1 周、始点・終点は 0 度の位置）
+                                elm.fi = 3
+                                elm.ea = pi * 2
+                                elm.sx = elm.cx + elm.ra
+                                elm.sy = elm.cy
+                                elm.ex = elm.sx
+                                elm.ey = elm.sy
                             End If
                         End If
-                        dxfElem(ec).tx = rect.tx
-                        dxfElem(ec).ty = rect.ty
-                        dxfElem(ec).bx = rect.bx
-                        dxfElem(ec).by = rect.by
-                        ec += 1
+                        addElm(elm)
                     End If
                 End If
                 buf = fileReader.ReadLine()
             Loop
             fileReader.Close()
+        End Sub
+
+        '要素を末尾に加え、外接矩形を求める（rectangSearchA は dxfElem(ec) を読む）
+        Private Sub addElm(ByVal elm As dxfData)
+            Dim calc As New commonCalc.clsCommonCalc
+            Dim rect As rectPoint
+            ReDim Preserve dxfElem(ec)
+            dxfElem(ec) = elm
+            Select Case elm.fi
+                Case 2
+                    rect = calc.rectangSearchA(elm.cx, elm.cy, elm.ra, elm.sa, elm.ea)
+                Case 3
+                    rect = calc.rectangSearchC(elm.cx, elm.cy, elm.ra)
+                Case Else
+                    rect = calc.rectangSearchL(elm.sx, elm.sy, elm.ex, elm.ey)
+            End Select
+            dxfElem(ec).tx = rect.tx
+            dxfElem(ec).ty = rect.ty
+            dxfElem(ec).bx = rect.bx
+            dxfElem(ec).by = rect.by
+            ec += 1
         End Sub
 
         '表示中の要素（gr >= 0）を JWC_TEMP.TXT に書く。先頭の hd で Jw_cad は選択データを置き換える
