@@ -20,6 +20,7 @@ Module jw
             Dim sa As Double
             Dim ea As Double
             Dim elm As dxfData
+            Dim reader As New mainRead.clsMainRead
 
             dxfElem = Nothing
             letterCont = Nothing
@@ -97,33 +98,13 @@ Module jw
                                 elm.ey = elm.sy
                             End If
                         End If
-                        addElm(elm)
+                        '末尾に加え外接矩形を求めるのは readDxf と同じ
+                        reader.addElm(elm)
                     End If
                 End If
                 buf = fileReader.ReadLine()
             Loop
             fileReader.Close()
-        End Sub
-
-        '要素を末尾に加え、外接矩形を求める（rectangSearchA は dxfElem(ec) を読む）
-        Private Sub addElm(ByVal elm As dxfData)
-            Dim calc As New commonCalc.clsCommonCalc
-            Dim rect As rectPoint
-            ReDim Preserve dxfElem(ec)
-            dxfElem(ec) = elm
-            Select Case elm.fi
-                Case 2
-                    rect = calc.rectangSearchA(elm.cx, elm.cy, elm.ra, elm.sa, elm.ea)
-                Case 3
-                    rect = calc.rectangSearchC(elm.cx, elm.cy, elm.ra)
-                Case Else
-                    rect = calc.rectangSearchL(elm.sx, elm.sy, elm.ex, elm.ey)
-            End Select
-            dxfElem(ec).tx = rect.tx
-            dxfElem(ec).ty = rect.ty
-            dxfElem(ec).bx = rect.bx
-            dxfElem(ec).by = rect.by
-            ec += 1
         End Sub
 
         '表示中の要素（gr >= 0）を JWC_TEMP.TXT に書く。先頭の hd で Jw_cad は選択データを置き換える
