@@ -208,7 +208,7 @@ Module mainRead
         End Sub
 
         '要素を末尾に加え、外接矩形を求める（rectangSearchA は dxfElem(ec) を読む）
-        Private Sub addElm(ByVal elm As dxfData)
+        Friend Sub addElm(ByVal elm As dxfData)
             Dim rect As rectPoint
             ReDim Preserve dxfElem(ec)
             dxfElem(ec) = elm
