@@ -8,6 +8,7 @@ Module Graphic
     End Structure
     Public Class clsGraphic
         Private Const pickRange As Single = 4      '選択できる距離（ピクセル）
+        Private calc As New commonCalc.clsCommonCalc
 
         '図面座標からフィット表示のピクセルへ（y は下向き）
         Private Function picX(ByVal x As Double) As Single
@@ -125,14 +126,14 @@ Module Graphic
                     With regrElm(i)
                         Select Case kind
                             Case 0
-                                d = pntDist(x, y, .sx, .sy)
+                                d = calc.LenghtL(x, y, .sx, .sy)
                             Case 1
                                 d = lineDist(x, y, .sx, .sy, .ex, .ey)
                             Case 2, 3
                                 r = .rw / 2
                                 cx = .rx + r
                                 cy = .ry + r
-                                d = Math.Abs(pntDist(x, y, cx, cy) - r)
+                                d = Math.Abs(calc.LenghtL(x, y, cx, cy) - r)
                                 If kind = 2 Then
                                     '弧の範囲外なら端点までの距離
                                     ang = Math.Atan2(cy - y, x - cx)
@@ -140,7 +141,7 @@ Module Graphic
                                         ang += pi * 2
                                     Loop
                                     If ang > dxfElem(i).ea Then
-                                        d = Math.Min(pntDist(x, y, .sx, .sy), pntDist(x, y, .ex, .ey))
+                                        d = Math.Min(calc.LenghtL(x, y, .sx, .sy), calc.LenghtL(x, y, .ex, .ey))
                                     End If
                                 End If
                             Case Else
@@ -155,16 +156,12 @@ Module Graphic
             Next
         End Function
 
-        Private Function pntDist(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
-            Return Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
-        End Function
-
         '点から線分までの距離
         Private Function lineDist(ByVal x As Double, ByVal y As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
             Dim l2 As Double = (x2 - x1) ^ 2 + (y2 - y1) ^ 2
             Dim t As Double = 0
             If l2 > 0 Then t = Math.Max(0, Math.Min(1, ((x - x1) * (x2 - x1) + (y - y1) * (y2 - y1)) / l2))
-            Return pntDist(x, y, x1 + t * (x2 - x1), y1 + t * (y2 - y1))
+            Return calc.LenghtL(x, y, x1 + t * (x2 - x1), y1 + t * (y2 - y1))
         End Function
     End Class
 End Module

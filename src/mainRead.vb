@@ -212,7 +212,7 @@ Module mainRead
             Dim rect As rectPoint
             ReDim Preserve dxfElem(ec)
             dxfElem(ec) = elm
-            Select Case elm.fi
+            Select Case elm.fi - Int(elm.fi / 10) * 10
                 Case 2
                     rect = calc.rectangSearchA(elm.cx, elm.cy, elm.ra, elm.sa, elm.ea)
                 Case 3

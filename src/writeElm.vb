@@ -9,6 +9,7 @@ Module writeElm
     ''' </summary>
     Public Class clsWriteElm
         Private calc As New commonCalc.clsCommonCalc
+        Private reader As New mainRead.clsMainRead      '要素の追加と外接矩形
 
         'ミシン・リード罫（kind: "mis" / "lead"、n: 対象要素）
         Public Sub writeCutter(ByVal kind As String, ByVal n As Integer)
@@ -149,39 +150,33 @@ Module writeElm
             Return ((dxfElem(m).sx - x0) * ly - (dxfElem(m).sy - y0) * lx) / de
         End Function
 
-        '末尾に要素を 1 つ用意する（n: 画層・線種・色を受け継ぐ要素、-1 はトンボ用の既定値）
-        Private Sub newElm(ByVal n As Integer)
-            ReDim Preserve dxfElem(ec)
-            ReDim Preserve grElm(ec)
-            ReDim Preserve regrElm(ec)
+        '新しい要素（n: 画層・線種・色を受け継ぐ要素、-1 はトンボ用の既定値）
+        Private Function newElm(ByVal n As Integer, ByVal fi As Integer) As dxfData
             If n < 0 Then
-                dxfElem(ec) = New dxfData
-                dxfElem(ec).la = "0"
-                dxfElem(ec).va = "CONTINUOUS"
-                dxfElem(ec).co = 7
+                newElm.la = "0"
+                newElm.va = "CONTINUOUS"
+                newElm.co = 7
             Else
-                dxfElem(ec) = dxfElem(n)
+                newElm = dxfElem(n)
             End If
-            dxfElem(ec).gr = grCounter
-            dxfElem(ec).sc = 0
-            dxfElem(ec).se = False
-        End Sub
+            newElm.fi = fi
+            newElm.gr = grCounter
+            newElm.sc = 0
+            newElm.se = False
+        End Function
 
         Private Sub addLine(ByVal n As Integer, ByVal kindNo As Integer, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
-            Dim rc As rectPoint
-            newElm(n)
-            dxfElem(ec).fi = kindNo + 1
-            dxfElem(ec).sx = x1
-            dxfElem(ec).sy = y1
-            dxfElem(ec).ex = x2
-            dxfElem(ec).ey = y2
-            rc = calc.rectangSearchL(x1, y1, x2, y2)
-            setRect(rc)
-            ec += 1
+            Dim elm As dxfData = newElm(n, kindNo + 1)
+            elm.sx = x1
+            elm.sy = y1
+            elm.ex = x2
+            elm.ey = y2
+            reader.addElm(elm)
         End Sub
 
         '弧（角度はラジアン、0 度を通る弧は開始角度が負）
         Private Sub addArc(ByVal n As Integer, ByVal kindNo As Integer, ByVal a1 As Double, ByVal a2 As Double)
+            Dim elm As dxfData = newElm(n, kindNo + 2)
             Do While a1 >= pi * 2
                 a1 -= pi * 2 : a2 -= pi * 2
             Loop
@@ -191,24 +186,13 @@ Module writeElm
             If a2 > pi * 2 + 0.000000001 Then
                 a1 -= pi * 2 : a2 -= pi * 2
             End If
-            newElm(n)
-            dxfElem(ec).fi = kindNo + 2
-            dxfElem(ec).sa = a1
-            dxfElem(ec).ea = a2
-            dxfElem(ec).sx = dxfElem(ec).cx + dxfElem(ec).ra * Math.Cos(a1)
-            dxfElem(ec).sy = dxfElem(ec).cy + dxfElem(ec).ra * Math.Sin(a1)
-            dxfElem(ec).ex = dxfElem(ec).cx + dxfElem(ec).ra * Math.Cos(a2)
-            dxfElem(ec).ey = dxfElem(ec).cy + dxfElem(ec).ra * Math.Sin(a2)
-            'rectangSearchA は dxfElem(ec) を読む
-            setRect(calc.rectangSearchA(dxfElem(ec).cx, dxfElem(ec).cy, dxfElem(ec).ra, a1, a2))
-            ec += 1
-        End Sub
-
-        Private Sub setRect(ByVal rc As rectPoint)
-            dxfElem(ec).tx = rc.tx
-            dxfElem(ec).ty = rc.ty
-            dxfElem(ec).bx = rc.bx
-            dxfElem(ec).by = rc.by
+            elm.sa = a1
+            elm.ea = a2
+            elm.sx = elm.cx + elm.ra * Math.Cos(a1)
+            elm.sy = elm.cy + elm.ra * Math.Sin(a1)
+            elm.ex = elm.cx + elm.ra * Math.Cos(a2)
+            elm.ey = elm.cy + elm.ra * Math.Sin(a2)
+            reader.addElm(elm)
         End Sub
     End Class
 End Module
