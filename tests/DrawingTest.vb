@@ -4,6 +4,7 @@ Imports System.Reflection
 
 '図面を開く・表示・拡大・フィット・選択・DXF 保存
 Public Class DrawingTest
+    Inherits GuiTest
     Private Shared dxfA As String = Path.Combine(Path.GetTempPath(), "i3-test-a.dxf")
 
     '線分2本・上半分の弧・円・点・膨らみのある LWPOLYLINE
@@ -21,21 +22,16 @@ Public Class DrawingTest
         Return GetType(Form1).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Function
 
-    'モーダルのファイルダイアログにパスを入れて確定する
+    'モーダルのファイルダイアログにパスを入れて確定する。プログラムは前のフォルダを Windows の形（\ 区切り）で
+    '記録するので、Mono のダイアログが開けないフォルダから始まらないよう一時フォルダを入れておく
     Private Shared Sub answerDialog(ByVal p As String)
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each fm As Form In Application.OpenForms
-                                   If Not TypeOf fm Is Form1 Then
-                                       t.Stop()
-                                       Dim cs = allControls(fm)
-                                       cs.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = p
-                                       cs.OfType(Of Button)().First(Function(b) b.Text.Contains("Open") Or b.Text.Contains("Save")).PerformClick()
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
+        SaveSetting(regName, "Path", "inputName", Path.GetTempPath())
+        SaveSetting(regName, "Path", "outName", Path.GetTempPath())
+        onModal(Sub(fm)
+                    Dim cs = allControls(fm)
+                    cs.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = p
+                    cs.OfType(Of Button)().First(Function(b) b.Text.Contains("Open") Or b.Text.Contains("Save")).PerformClick()
+                End Sub)
     End Sub
     Private Shared Function allControls(ByVal c As Control) As List(Of Control)
         Dim l As New List(Of Control)

@@ -3,6 +3,7 @@ Option Explicit On
 Imports System.Reflection
 
 Public Class HelpVersionTest
+    Inherits GuiTest
     Private Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
     Private Sub Run(ByVal f As Form1, ByVal name As String, ByVal ParamArray args() As Object)
@@ -36,23 +37,15 @@ Public Class HelpVersionTest
         Dim f As New Form1
         f.Show()
         Dim seen As New Collections.Generic.List(Of String)
-        Dim tm As New Timer With {.Interval = 300}
-        AddHandler tm.Tick, Sub()
-                                For Each w As Form In Application.OpenForms
-                                    Dim d As frmRight = TryCast(w, frmRight)
-                                    If d IsNot Nothing AndAlso d.Visible Then
-                                        seen.Add(d.Label1.Text & "|" & d.Label2.Text)
-                                        'OK で閉じないときも止まらないように閉じる
-                                        If seen.Count > 2 Then d.Close() Else d.Button1.PerformClick()
-                                        Exit For
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        'メニューとツールバーのバージョン
+        Dim okClick As Action(Of Form) = Sub(d)
+                                             seen.Add(CType(d, frmRight).Label1.Text & "|" & CType(d, frmRight).Label2.Text)
+                                             CType(d, frmRight).Button1.PerformClick()
+                                         End Sub
+        'メニューとツールバーのバージョン。OK で閉じなければ止まらずに失敗する
+        whenShown(Function(x) TypeOf x Is frmRight, okClick)
         Run(f, "MenuItem13_Click", f, EventArgs.Empty)
+        whenShown(Function(x) TypeOf x Is frmRight, okClick)
         Run(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(19)))
-        tm.Stop()
         f.Hide()
         Dim v As String = GetType(Form1).Assembly.GetName().Version.ToString()
         Assert.Equal(2, seen.Count)

@@ -3,26 +3,15 @@ Option Explicit On
 Imports System.Reflection
 
 Public Class HpglTest
-    '次のモーダルなダイアログが開いたら act を一度呼ぶ（モーダルループの中で Timer が動く）
-    Private Sub onDialog(ByVal act As Action)
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               t.Stop()
-                               act()
-                           End Sub
-        t.Start()
-    End Sub
+    Inherits GuiTest
 
-    '開いているメッセージボックスの題名を返して閉じる
-    Private Function closeMsgBox() As String
-        closeMsgBox = Nothing
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not (TypeOf f Is Form1 OrElse TypeOf f Is Form2 OrElse TypeOf f Is frmRsSet OrElse TypeOf f Is frmHpout) Then
-                closeMsgBox = f.Text
-                f.Close()
-            End If
-        Next
-    End Function
+    '次に開くメッセージボックスを閉じ、その題名を title に入れる
+    Private Sub closeMsgBox(ByVal title As Action(Of String))
+        onModal(Sub(m)
+                    title(m.Text)
+                    m.Close()
+                End Sub)
+    End Sub
 
     Private Function elm(ByVal fi As Integer, ByVal gr As Integer, ByVal sx As Double, ByVal sy As Double, ByVal ex As Double, ByVal ey As Double) As dxfData
         elm = New dxfData
@@ -45,12 +34,11 @@ Public Class HpglTest
         ec = 6
         Dim path As String = System.IO.Path.GetTempFileName()
         Dim f As New Form1
-        onDialog(Sub()
-                     Dim d As frmHpout = Application.OpenForms.OfType(Of frmHpout)().FirstOrDefault()
-                     If d Is Nothing Then Exit Sub
-                     d.hpFileWrite(path)
-                     d.Close()
-                 End Sub)
+        whenShown(Function(x) TypeOf x Is frmHpout,
+                  Sub(d)
+                      CType(d, frmHpout).hpFileWrite(path)
+                      d.Close()
+                  End Sub)
         GetType(Form1).GetMethod("MenuItem19_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
         Assert.Equal("IN;SP2;" & vbCrLf & "PU0,0;PD100,50;" & vbCrLf & "PU30,0;PD40,0;" & vbCrLf _
                      & "PU50,30;PD;AA50,50,180;" & vbCrLf & "PU10,0;PD;AA0,0,360;" & vbCrLf & "PU70,80;PD;PU;" & vbCrLf & "PU;SP0;" & vbCrLf,
@@ -68,7 +56,7 @@ Public Class HpglTest
         For Each bad As String() In {New String() {"abc", "1"}, New String() {"0", "1"}, New String() {"40", "1.5"}}
             f.TextBox1.Text = bad(0) : f.TextBox2.Text = bad(1)
             Dim title As String = Nothing
-            onDialog(Sub() title = closeMsgBox())
+            closeMsgBox(Sub(t) title = t)
             f.Button1.PerformClick()
             Assert.Equal("入力エラー", title)
             Assert.True(f.Visible)
@@ -115,7 +103,7 @@ Public Class HpglTest
         ReDim dxfElem(0)
         ec = 1
         Dim title As String = Nothing
-        onDialog(Sub() title = closeMsgBox())
+        closeMsgBox(Sub(t) title = t)
         Assert.False(New frmHpout().hpPortWrite())
         Assert.Equal("出力エラー", title)
     End Sub

@@ -4,32 +4,18 @@ Imports System.Reflection
 
 'Jw_cad との受け渡し（JWC_TEMP.TXT、外部変形設定）
 Public Class JwTest
-    Implements IDisposable
+    Inherits GuiTest
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "vbn169jw" & Process.GetCurrentProcess().Id)
 
     Public Sub New()
         Directory.CreateDirectory(dir)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         For Each p As String In Directory.GetFileSystemEntries(Path.GetTempPath(), Path.GetFileName(dir) & "*")
             If File.Exists(p) Then File.Delete(p) Else Directory.Delete(p, True)
         Next
-    End Sub
-
-    '次に開くモーダル画面に act を行うタイマー
-    Private Sub onModal(ByVal act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.Modal Then
-                                       t.Stop()
-                                       act(f)
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
+        MyBase.Dispose()
     End Sub
 
     Private Sub click(ByVal f As Form1, ByVal name As String)

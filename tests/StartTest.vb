@@ -1,9 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-'全体の状態（dxfElem など）を共有するので並列に走らせない
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class StartTest
     <Fact>
     Public Sub MainWindowOpensWithToolbarImagesAndStatus()

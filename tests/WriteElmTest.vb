@@ -4,6 +4,7 @@ Imports System.Reflection
 
 'ミシン・リード罫・トンボ・ジッパーと元に戻す
 Public Class WriteElmTest
+    Inherits GuiTest
     Private f As Form1
 
     Public Sub New()
@@ -28,36 +29,24 @@ Public Class WriteElmTest
         GetType(Form1).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Sub
 
-    '開いたフォームを Timer から操作する（モーダルの間も Tick は回る）
-    Private Shared Sub whenOpen(pred As Func(Of Form, Boolean), act As Action(Of Form))
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                Dim d = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso pred(x))
-                                If d Is Nothing Then Exit Sub
-                                tm.Stop()
-                                act(d)
-                            End Sub
-        tm.Start()
-    End Sub
-
     Private Shared Sub fill(Of T As Form)(a$, b$, Optional btn$ = "btnOK")
-        whenOpen(Function(x) TypeOf x Is T,
-                 Sub(d)
-                     d.Controls("TextBox1").Text = a
-                     d.Controls("TextBox2").Text = b
-                     CType(d.Controls(btn), Button).PerformClick()
-                 End Sub)
+        whenShown(Function(x) TypeOf x Is T,
+                  Sub(d)
+                      d.Controls("TextBox1").Text = a
+                      d.Controls("TextBox2").Text = b
+                      CType(d.Controls(btn), Button).PerformClick()
+                  End Sub)
     End Sub
 
     '値を拒むメッセージを閉じ、開いたままのダイアログをキャンセルする
     Private Shared Sub refuseThenCancel(Of T As Form)(a$, b$, caps As List(Of String))
         fill(Of T)(a, b)
-        whenOpen(Function(x) Not TypeOf x Is T AndAlso Not TypeOf x Is Form1,
-                 Sub(m)
-                     caps.Add(m.Text)
-                     m.Close()
-                     fill(Of T)("1", "1", "btnCancel")
-                 End Sub)
+        whenShown(Function(x) Not TypeOf x Is T,
+                  Sub(m)
+                      caps.Add(m.Text)
+                      m.Close()
+                      fill(Of T)("1", "1", "btnCancel")
+                  End Sub)
     End Sub
 
     Private Shared Function pieces() As dxfData()
