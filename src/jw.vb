@@ -55,51 +55,29 @@ Module jw
                         elm.la = curLa
                         If w(0) = "pt" Then
                             '点
-                            elm.fi = 0
                             elm.sx = Val(w(1))
                             elm.sy = Val(w(2))
                             elm.ex = elm.sx
                             elm.ey = elm.sy
+                            reader.addElm(elm)
                         ElseIf w(0) <> "ci" Then
-                            '線分
-                            elm.fi = 1
-                            elm.sx = Val(w(0))
-                            elm.sy = Val(w(1))
-                            elm.ex = Val(w(2))
-                            elm.ey = Val(w(3))
-                        Else
-                            elm.cx = Val(w(1))
-                            elm.cy = Val(w(2))
-                            elm.ra = Val(w(3))
-                            If w.Length > 5 Then
-                                '弧（開始角 終了角 扁平率 傾き、度）。傾きは角度に足す
-                                elm.fi = 2
-                                sa = Val(w(4))
-                                ea = Val(w(5))
-                                If w.Length > 7 Then
-                                    sa += Val(w(7))
-                                    ea += Val(w(7))
-                                End If
-                                elm.sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
-                                elm.ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
-                                '0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
-                                If elm.sa > elm.ea Then elm.sa -= pi * 2
-                                elm.sx = elm.cx + elm.ra * Math.Cos(elm.sa)
-                                elm.sy = elm.cy + elm.ra * Math.Sin(elm.sa)
-                                elm.ex = elm.cx + elm.ra * Math.Cos(elm.ea)
-                                elm.ey = elm.cy + elm.ra * Math.Sin(elm.ea)
-                            Else
-                                '円（0 から 1 周、始点・終点は 0 度の位置）
-                                elm.fi = 3
-                                elm.ea = pi * 2
-                                elm.sx = elm.cx + elm.ra
-                                elm.sy = elm.cy
-                                elm.ex = elm.sx
-                                elm.ey = elm.sy
+                            reader.setLine(elm, Val(w(0)), Val(w(1)), Val(w(2)), Val(w(3)))
+                        ElseIf w.Length > 5 Then
+                            '弧（開始角 終了角 扁平率 傾き、度）。傾きは角度に足す
+                            sa = Val(w(4))
+                            ea = Val(w(5))
+                            If w.Length > 7 Then
+                                sa += Val(w(7))
+                                ea += Val(w(7))
                             End If
+                            sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
+                            ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
+                            '0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
+                            If sa > ea Then sa -= pi * 2
+                            reader.setArc(elm, Val(w(1)), Val(w(2)), Val(w(3)), sa, ea)
+                        Else
+                            reader.setCircle(elm, Val(w(1)), Val(w(2)), Val(w(3)))
                         End If
-                        '末尾に加え外接矩形を求めるのは readDxf と同じ
-                        reader.addElm(elm)
                     End If
                 End If
                 buf = fileReader.ReadLine()

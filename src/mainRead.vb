@@ -134,16 +134,7 @@ Module mainRead
                     If a1 > a2 Then a1 -= pi * 2
                     setArc(elm, vx(0), vy(0), r, a1, a2)
                 Case "CIRCLE"
-                    elm.fi = 3
-                    elm.cx = vx(0)
-                    elm.cy = vy(0)
-                    elm.ra = r
-                    elm.ea = pi * 2
-                    elm.sx = vx(0) + r
-                    elm.sy = vy(0)
-                    elm.ex = elm.sx
-                    elm.ey = elm.sy
-                    addElm(elm)
+                    setCircle(elm, vx(0), vy(0), r)
                 Case "TEXT"
                     ReDim Preserve letterCont(le)
                     letterCont(le).x = vx(0)
@@ -183,7 +174,7 @@ Module mainRead
             Next
         End Sub
 
-        Private Sub setLine(ByVal elm As dxfData, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
+        Friend Sub setLine(ByVal elm As dxfData, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double)
             elm.fi = 1
             elm.sx = x1
             elm.sy = y1
@@ -193,7 +184,7 @@ Module mainRead
         End Sub
 
         '弧：反時計回りに sa から ea、始点は sa、終点は ea の位置
-        Private Sub setArc(ByVal elm As dxfData, ByVal cx As Double, ByVal cy As Double, ByVal ra As Double, ByVal sa As Double, ByVal ea As Double)
+        Friend Sub setArc(ByVal elm As dxfData, ByVal cx As Double, ByVal cy As Double, ByVal ra As Double, ByVal sa As Double, ByVal ea As Double)
             elm.fi = 2
             elm.cx = cx
             elm.cy = cy
@@ -204,6 +195,20 @@ Module mainRead
             elm.sy = cy + ra * Math.Sin(sa)
             elm.ex = cx + ra * Math.Cos(ea)
             elm.ey = cy + ra * Math.Sin(ea)
+            addElm(elm)
+        End Sub
+
+        '円：0 から一周、始点・終点は 0 度の位置
+        Friend Sub setCircle(ByVal elm As dxfData, ByVal cx As Double, ByVal cy As Double, ByVal ra As Double)
+            elm.fi = 3
+            elm.cx = cx
+            elm.cy = cy
+            elm.ra = ra
+            elm.ea = pi * 2
+            elm.sx = cx + ra
+            elm.sy = cy
+            elm.ex = elm.sx
+            elm.ey = elm.sy
             addElm(elm)
         End Sub
 
