@@ -135,8 +135,8 @@ Module Graphic
                                 cy = .ry + r
                                 d = Math.Abs(calc.LenghtL(x, y, cx, cy) - r)
                                 If kind = 2 Then
-                                    '弧の範囲外なら端点までの距離
-                                    ang = Math.Atan2(cy - y, x - cx)
+                                    '弧の範囲外なら端点までの距離。角度は sa から 1 周の内へ（sa は -2π 以上）
+                                    ang = calc.grCalcAng(cx, cy, x, y) - pi * 2
                                     Do While ang < dxfElem(i).sa
                                         ang += pi * 2
                                     Loop

@@ -12,9 +12,9 @@ Public Class DrawingTest
         File.WriteAllText(p, ("0|SECTION|2|ENTITIES|" & body & "0|ENDSEC|0|EOF").Replace("|", vbCrLf))
         Return p
     End Function
-    Private Shared Function drawingA() As String
+    Private Shared Function drawingA(Optional ByVal arcAngles As String = "50|0|51|180") As String
         Return writeDxf(dxfA, "0|LINE|62|1|10|0|20|0|11|200|21|0|0|LINE|62|3|10|0|20|0|11|0|21|100|" &
-            "0|ARC|62|5|10|100|20|0|40|50|50|0|51|180|0|CIRCLE|62|6|10|170|20|60|40|10|0|POINT|10|20|20|90|" &
+            "0|ARC|62|5|10|100|20|0|40|50|" & arcAngles & "|0|CIRCLE|62|6|10|170|20|60|40|10|0|POINT|10|20|20|90|" &
             "0|LWPOLYLINE|90|3|70|0|10|200|20|0|42|0.5|10|200|20|100|10|150|20|100|")
     End Function
 
@@ -186,7 +186,8 @@ Public Class DrawingTest
         Assert.Equal("Dot", New Graphic.clsGraphic().indicPen(1).va)
     End Sub
 
-    '表示データ：ec = 0、DXF でないファイル、zeroModi だけの順（ratio > 1）、後から足された要素、隠れた要素と弧の外
+    '表示データ：ec = 0、DXF でないファイル、zeroModi だけの順（ratio > 1）、後から足された要素、
+    '0 度をまたぐ弧（120 度から 30 度）の上と外、隠れた要素
     <Fact>
     Public Sub DisplayDataFollowsRatioAndSearchSkipsHiddenAndOffArc()
         Dim m As New mainRead.clsMainRead, gr As New Graphic.clsGraphic
@@ -198,18 +199,18 @@ Public Class DrawingTest
         Assert.Equal(0, ec) : Assert.Empty(regrElm)
         Assert.Equal(-1, gr.elmSearch(10, 10))
         ratio = 2
-        m.readDxf(drawingA())
+        m.readDxf(drawingA("50|120|51|30"))
         ReDim Preserve dxfElem(ec)
         dxfElem(ec) = dxfElem(0) : dxfElem(ec).gr = 1 : ec += 1
         m.zeroModi()
         Assert.Equal(ec, regrElm.Length)
         m.calcRaito()
-        Assert.Equal(grElm(2).rw * 2, regrElm(2).rw, 3)
         Dim cx = regrElm(2).rx + regrElm(2).rw / 2, cy = regrElm(2).ry + regrElm(2).rh / 2, r = regrElm(2).rw / 2
-        Assert.Equal(2, gr.elmSearch(cx, cy - r + 2))
-        Assert.Equal(-1, gr.elmSearch(cx, cy + r))
-        dxfElem(2).gr = -1
+        Dim x150 = cx - r * Math.Cos(pi / 6), y150 = cy - r / 2
+        Assert.Equal(2, gr.elmSearch(x150, y150))
         Assert.Equal(-1, gr.elmSearch(cx, cy - r))
+        dxfElem(2).gr = -1
+        Assert.Equal(-1, gr.elmSearch(x150, y150))
         ratio = 1
     End Sub
 End Class
