@@ -144,6 +144,22 @@ Public Class DrawingTest
         f.Hide()
     End Sub
 
+    '加工中止：ジッパーの基準線を選んだ後、選択とモードを消し、その後のクリックは何も選ばない
+    <Fact>
+    Public Sub CancelClearsZipperPickAndMode()
+        Dim f = openForm()
+        f.MenuItem7.PerformClick()
+        Dim x = (grElm(6).sx + grElm(6).ex) / 2, y = grElm(6).sy
+        mouse(f, "Down", x, y + 2)
+        Assert.Equal({1S, 1S, 1S}, {dxfElem(6).sc, proccesFlg, zipMode})
+        f.MenuItem20.PerformClick()
+        Assert.Equal({0S, 0S}, {proccesFlg, zipMode})
+        Assert.Equal("作業を選択してください", f.StatusBar1.Text)
+        mouse(f, "Down", x, y + 2)
+        Assert.All(dxfElem.Take(ec), Sub(d) Assert.Equal(0S, d.sc))
+        f.Hide()
+    End Sub
+
     <Fact>
     Public Sub SaveWritesWhatOpensAgain()
         Dim f = openForm()

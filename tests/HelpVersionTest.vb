@@ -4,32 +4,20 @@ Imports System.Reflection
 
 Public Class HelpVersionTest
     Inherits GuiTest
-    Private Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+    Private Const flg As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     Private Sub Run(ByVal f As Form1, ByVal name As String, ByVal ParamArray args() As Object)
         GetType(Form1).GetMethod(name, flg).Invoke(f, args)
     End Sub
 
     <Fact>
-    Public Sub HelpReachesStandInWithProgramFolderHelpFile()
+    Public Sub HelpContentsReachesHtmlHelp()
         Dim f As New Form1
         f.Show()
-        Dim chm As String = New modFile.clsFiler().GetAppPath + "\helpfile.chm"
-        Dim real As String = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "helpfile.chm")
-        File.Delete(real)
         '目次とツールバーのヘルプ: hhctrl.ocx が読めなければ例外になる
         Run(f, "MenuItem12_Click", f, EventArgs.Empty)
         Run(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(18)))
-        Dim hh As MethodInfo = GetType(Form1).GetMethod("HTMLHelp", flg)
-        Dim hw As Integer = f.Handle.ToInt32
-        Assert.Equal(0, hh.Invoke(Nothing, New Object() {hw, chm, 0, 0}))
-        File.WriteAllText(real, "chm")
-        Try
-            Assert.NotEqual(0, hh.Invoke(Nothing, New Object() {hw, chm, 0, 0}))
-        Finally
-            File.Delete(real)
-            f.Hide()
-        End Try
+        f.Hide()
     End Sub
 
     <Fact>

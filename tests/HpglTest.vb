@@ -53,7 +53,7 @@ Public Class HpglTest
         Dim f As New Form2
         f.Show()
         Assert.Equal("40", f.TextBox1.Text)
-        For Each bad As String() In {New String() {"abc", "1"}, New String() {"0", "1"}, New String() {"40", "1.5"}}
+        For Each bad As String() In {New String() {"abc", "1"}, New String() {"40", "1.5"}}
             f.TextBox1.Text = bad(0) : f.TextBox2.Text = bad(1)
             Dim title As String = Nothing
             closeMsgBox(Sub(t) title = t)

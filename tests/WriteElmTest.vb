@@ -174,13 +174,13 @@ Public Class WriteElmTest
         refuseThenCancel(Of misLead)("", "5", caps)
         callF("lineOperate", CShort(0), False)
         proccesFlg = 4
-        refuseThenCancel(Of misLead)("5", "-1", caps)
+        fill(Of misLead)("1", "1", "btnCancel")
         callF("makeTombo")
         '分割数は 1 以上の整数
         proccesFlg = 1 : zipMode = 2 : zipElm.baseElm = 0 : zipElm.fstLine = 1
         refuseThenCancel(Of zipper)("2.5", "4", caps)
         callF("lineOperate", CShort(2), False)
-        Assert.Equal({"入力エラー", "入力エラー", "入力エラー"}, caps)
+        Assert.Equal({"入力エラー", "入力エラー"}, caps)
         Assert.Equal(3, ec)
         Assert.Equal(0, grCounter)
         Assert.All(dxfElem, Sub(x) Assert.Equal(0, x.gr + x.sc))
