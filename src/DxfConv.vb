@@ -67,30 +67,33 @@ Public Class clsDxfConv
             tblRset(2) = 2 * tblRset(0) * theta - 2.0 * stpointX
             tblRset(3) = stpointX ^ 2.0 + tblRset(0) ^ 2.0 - polemRad ^ 2.0
             ' getRad never returns less than half the chord, so the discriminant is not negative
-            ' apart from rounding. With a bulge of plus or minus 1 both roots meet at the chord
-            ' midpoint.
-            tblRset(4) = (-tblRset(2) + Math.Sqrt(tblRset(2) ^ 2.0 - 4.0 * tblRset(1) * tblRset(3))) / (2.0 * tblRset(1))
+            ' apart from rounding, which is taken as 0. With a bulge of plus or minus 1 both roots
+            ' meet at the chord midpoint.
+            tblRset(4) = (-tblRset(2) + Math.Sqrt(Math.Max(0.0, tblRset(2) ^ 2.0 - 4.0 * tblRset(1) * tblRset(3)))) / (2.0 * tblRset(1))
             tblRset(5) = theta * tblRset(4) + ceYtmp
-            tblRset(6) = (-tblRset(2) - Math.Sqrt(tblRset(2) ^ 2.0 - 4.0 * tblRset(1) * tblRset(3))) / (2.0 * tblRset(1))
+            tblRset(6) = (-tblRset(2) - Math.Sqrt(Math.Max(0.0, tblRset(2) ^ 2.0 - 4.0 * tblRset(1) * tblRset(3)))) / (2.0 * tblRset(1))
             tblRset(7) = theta * tblRset(6) + ceYtmp
         ElseIf enpointX = stpointX Then
             tblRset(0) = stpointX ^ 2.0 + (ceYtmp - stpointY) ^ 2.0 - polemRad ^ 2.0
-            tblRset(4) = (2.0 * stpointX + Math.Sqrt((2.0 * stpointX) ^ 2.0 - 4.0 * tblRset(0))) / 2.0
+            tblRset(4) = (2.0 * stpointX + Math.Sqrt(Math.Max(0.0, (2.0 * stpointX) ^ 2.0 - 4.0 * tblRset(0)))) / 2.0
             tblRset(5) = ceYtmp
-            tblRset(6) = (2.0 * stpointX - Math.Sqrt((2.0 * stpointX) ^ 2.0 - 4.0 * tblRset(0))) / 2.0
+            tblRset(6) = (2.0 * stpointX - Math.Sqrt(Math.Max(0.0, (2.0 * stpointX) ^ 2.0 - 4.0 * tblRset(0)))) / 2.0
             tblRset(7) = ceYtmp
         ElseIf enpointY = stpointY Then
             tblRset(0) = stpointY ^ 2.0 + (ceXtmp - stpointX) ^ 2.0 - polemRad ^ 2.0
             tblRset(4) = ceXtmp
-            tblRset(5) = (2.0 * stpointY + Math.Sqrt((2.0 * stpointY) ^ 2.0 - 4.0 * tblRset(0))) / 2.0
+            tblRset(5) = (2.0 * stpointY + Math.Sqrt(Math.Max(0.0, (2.0 * stpointY) ^ 2.0 - 4.0 * tblRset(0)))) / 2.0
             tblRset(6) = ceXtmp
-            tblRset(7) = (2.0 * stpointY - Math.Sqrt((2.0 * stpointY) ^ 2.0 - 4.0 * tblRset(0))) / 2.0
+            tblRset(7) = (2.0 * stpointY - Math.Sqrt(Math.Max(0.0, (2.0 * stpointY) ^ 2.0 - 4.0 * tblRset(0)))) / 2.0
         End If
 
 
         ' Choosing between the two roots depends on the chord's direction and on vector. For a
         ' chord running toward larger x, vector 0 keeps the root above the chord line and vector 1
-        ' keeps the one below. The tests flip when the chord runs toward smaller x.
+        ' keeps the one below. The tests flip when the chord runs toward smaller x. An arc larger
+        ' than a half circle (bulge beyond plus or minus 1) has its centre on the other side, so
+        ' vector is flipped for this choice and set back after it.
+        If Math.Abs(polyMount) > 1 Then vector = 1 - vector
         If stpointX < enpointX And stpointY <> enpointY Then
             Select Case vector
                 Case 0R
@@ -207,6 +210,7 @@ Public Class clsDxfConv
             End Select
         End If
 
+        vector = getVector(polyMount)
         getArc.cx = ceX
         getArc.cy = ceY
 

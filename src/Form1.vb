@@ -73,12 +73,12 @@ Public Class Form1
         Dim i As Integer
         '描画エリアを空にする
         plotGraph = New Graphic.clsGraphic
-        ' A new bitmap is made on each call, so the whole view is redrawn from scratch. shiftX and
-        ' shiftY move the drawing left and up by the scroll amount.
+        ' A new bitmap is made on each call, so the whole view is redrawn from scratch; the one it
+        ' replaces is released. shiftX and shiftY move the drawing left and up by the scroll amount.
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+        If Not oldImage Is Nothing Then oldImage.Dispose()
         grpHandle = Graphics.FromImage(PictureBox1.Image)
-        letterCont = Nothing
-        le = 0
         For i = 0 To ec - 1
             ' Only the last decimal digit of fi picks the shape: 0 point, 1 line, 2 arc, 3 circle.
             ' For fi = 21 this is 21 - 20 = 1, a line. Other digits draw nothing.
@@ -190,7 +190,7 @@ Public Class Form1
             drugSt.y = e.Y
         Else
             '***クリックされた場所に存在する要素の算出
-            existNo = plotGraph.elmSearch(HScrollBar1.Value + e.X + cursorShihtX, VScrollBar1.Value + e.Y + cursorShihtX)
+            existNo = plotGraph.elmSearch(HScrollBar1.Value + e.X + cursorShihtX, VScrollBar1.Value + e.Y + cursorShihtY)
             '対象要素がみつかれば処理実行
             If existNo < 0 Or proccesFlg = 0 Then Exit Sub
             lineOperate(existNo, viewAngle)
@@ -198,7 +198,9 @@ Public Class Form1
 
 
         ' The visible surface is cleared. With ratio = 1 the offset goes back to the top-left.
-        PictureBox1.CreateGraphics().Clear(PictureBox1.BackColor)
+        Dim clearG As Graphics = PictureBox1.CreateGraphics()
+        clearG.Clear(PictureBox1.BackColor)
+        clearG.Dispose()
         If ratio = 1 Then
             shiftPos.tp = 0
             shiftPos.le = 0
@@ -212,7 +214,7 @@ Public Class Form1
         '#######################
         '###それぞれの処理の実行
         '#######################
-        If proccesFlg = 1 And dxfElem(existNo).fi <> 1 Then         'ジッパーで描画要素が直線要素でない場合
+        If proccesFlg = 1 And dxfElem(existNo).fi - Int(dxfElem(existNo).fi / 10) * 10 <> 1 Then         'ジッパーで描画要素が直線要素でない場合
             MsgBox("ジッパーに変換できるのは線分要素のみです", MsgBoxStyle.OkOnly, "要素が違います")
             Component.zeroModi()
             Component.calcRaito()
@@ -469,8 +471,9 @@ Public Class Form1
         If drugEnd.x - drugSt.x >= 0 And drugEnd.y - drugSt.y >= 0 Then
             g.DrawRectangle(System.Drawing.Pens.Cyan, drugSt.x, drugSt.y, drugEnd.x - drugSt.x, drugEnd.y - drugSt.y)
         Else
-            g.DrawRectangle(System.Drawing.Pens.Cyan, drugEnd.x, drugEnd.y, drugSt.x - drugEnd.x, drugSt.y - drugEnd.y)
+            g.DrawRectangle(System.Drawing.Pens.Cyan, Math.Min(drugSt.x, drugEnd.x), Math.Min(drugSt.y, drugEnd.y), Math.Abs(drugSt.x - drugEnd.x), Math.Abs(drugSt.y - drugEnd.y))
         End If
+        g.Dispose()
     End Sub
 
     Private Sub VScrollBar1_Scroll _
@@ -943,6 +946,7 @@ Public Class Form1
         Me.Refresh()
         misForm.ShowDialog(Me)
         If proccesDoFlg = False Then
+            proccesFlg = 0
             Exit Sub
         End If
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))

@@ -486,7 +486,7 @@ Module commonCalc
 
             If Kakudo < 0.0 Then
 
-                Kakudo = (pi * 2) + Kakudo
+                Kakudo = 360.0R + Kakudo
 
             End If
 

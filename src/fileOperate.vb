@@ -83,7 +83,7 @@ Module fileOperate
             filewriter.Write(vbCrLf & "  0")
             filewriter.Write(vbCrLf & "SECTION")
             filewriter.Write(vbCrLf & "  2")
-            filewriter.Write(vbCrLf & "ENDTAB")
+            filewriter.Write(vbCrLf & "TABLES")
             filewriter.Write(vbCrLf & "  0")
             filewriter.Write(vbCrLf & "ENDSEC")
             filewriter.Write(vbCrLf & "  0")
@@ -192,8 +192,6 @@ Module fileOperate
             ' This ENDSEC closes ENTITIES and follows the "  0" left by the header or the last
             ' entity.
             filewriter.Write(vbCrLf & "ENDSEC")
-            filewriter.Write(vbCrLf & "0")
-            filewriter.Write(vbCrLf & "ENDSEC")
             filewriter.Write(vbCrLf & "  0")
             filewriter.Write(vbCrLf & "EOF")
             filewriter.Close()
@@ -243,8 +241,8 @@ Module fileOperate
             ElseIf mlen = 5 And dlen <> 0 Then
                 numberTrim = originNbr & "0"
             ElseIf mlen > 6 And dlen <> 0 Then
-                ' More than six digits are rounded and then cut to dlen + 6 characters.
-                numberTrim = Left(Int(CDbl(originNbr) * 1000000 + 0.5) / 1000000, dlen + 6)
+                ' More than six digits are rounded to six: "2.0000001" gives "2.000000".
+                numberTrim = Format(Int(CDbl(originNbr) * 1000000 + 0.5) / 1000000, "0.000000")
             ElseIf dlen = 0 Then
                 numberTrim = originNbr & ".000000"
             Else
@@ -264,7 +262,7 @@ Module fileOperate
             Dim allName() As String
             If openMode = True Then
                 If cutFlg Then '名前のみ
-                    If GetAttr(fileStr) = vbDirectory Then   '指定されたものがフォルダの場合
+                    If (GetAttr(fileStr) And vbDirectory) = vbDirectory Then   '指定されたものがフォルダの場合
                         If InStr(fileStr, "\") = 0 Then
                             allName = Split(fileStr, ":")
                             tempName = allName(UBound(allName)) & "\"
@@ -285,7 +283,7 @@ Module fileOperate
                     End If
 
                 Else '親フォルダまで
-                    If GetAttr(fileStr) = vbDirectory Then
+                    If (GetAttr(fileStr) And vbDirectory) = vbDirectory Then
                         tempName = fileStr & "\"
                     Else
                         If InStr(fileStr, "\") = 0 Then
@@ -297,7 +295,7 @@ Module fileOperate
 
                                 Next i
                             End If
-                            tempName = fileStr & "\"
+                            tempName = tempName & "\"
                         Else
                             allName = Split(fileStr, "\")
                             tempName = allName(0)
@@ -323,7 +321,7 @@ Module fileOperate
                             tempName = tempName & ":" & allName(i)
                         Next i
                     End If
-                    tempName = fileStr & "\"
+                    tempName = tempName & "\"
                 Else
                     allName = Split(fileStr, "\")
                     tempName = allName(0)

@@ -45,6 +45,8 @@ Module globalData
         Dim y As Double
         Dim hi As Double
         Dim st As String
+        Dim dx As Double        '文字列の向きと長さ（Jw の ch）
+        Dim dy As Double
     End Structure
 
     '外接矩形（ruberCalc の返り値）
@@ -99,6 +101,7 @@ Module globalData
     Public ratio As Single = 1          '表示倍率（1:フィット）
     Public Const regName As String = "vbn169"
     Public cursorShihtX As Integer = 0
+    Public cursorShihtY As Integer = 0
     Public bootInfo As String = ""      'コマンドライン
 
     Public Sub Main()

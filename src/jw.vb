@@ -46,6 +46,8 @@ Module jw
                         ReDim Preserve letterCont(le)
                         letterCont(le).x = Val(w(1))
                         letterCont(le).y = Val(w(2))
+                        letterCont(le).dx = Val(w(3))
+                        letterCont(le).dy = Val(w(4))
                         letterCont(le).st = Regex.Match(buf, "^\s*ch(\s+\S+){4}\s(.*)$").Groups(2).Value
                         le += 1
                     ElseIf (w(0) = "pt" And w.Length > 2) Or (w(0) = "ci" And w.Length > 3) Or (IsNumeric(w(0)) And w.Length > 3) Then
@@ -85,7 +87,7 @@ Module jw
             fileReader.Close()
         End Sub
 
-        '表示中の要素（gr >= 0）を JWC_TEMP.TXT に書く。先頭の hd で Jw_cad は選択データを置き換える
+        '表示中の要素（gr >= 0）と文字を JWC_TEMP.TXT に書く。先頭の hd で Jw_cad は選択データを置き換える
         Public Sub writeJw(ByVal myfileName As String)
             Dim filewriter As New StreamWriter(myfileName, False, Encoding.Default)
             Dim i As Integer
@@ -126,6 +128,10 @@ Module jw
                             filewriter.Write(vbCrLf & "ci " & jwNum(dxfElem(i).cx) & " " & jwNum(dxfElem(i).cy) & " " & jwNum(dxfElem(i).ra))
                     End Select
                 End If
+            Next i
+            '文字も書き戻す（hd で置き換えられるため）
+            For i = 0 To le - 1
+                filewriter.Write(vbCrLf & "ch " & jwNum(letterCont(i).x) & " " & jwNum(letterCont(i).y) & " " & jwNum(letterCont(i).dx) & " " & jwNum(letterCont(i).dy) & " " & letterCont(i).st)
             Next i
             filewriter.Write(vbCrLf)
             filewriter.Close()

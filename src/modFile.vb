@@ -138,8 +138,7 @@ Module modFile
 
         ''' <summary>
         ''' cutFlg True returns the last path element and False the parent folder; folders get a
-        ''' trailing "\". GetAttr needs an existing path. The test is equality, not a bit test, so a
-        ''' folder with any other attribute set takes the file branch.
+        ''' trailing "\". GetAttr needs an existing path.
         ''' </summary>
         Public Function fileCut(ByVal fileStr As String, ByVal cutFlg As Boolean) As String
             Dim tempName As String
@@ -149,7 +148,7 @@ Module modFile
             Dim allName() As String
 
             If cutFlg Then '名前のみ
-                If GetAttr(fileStr) = vbDirectory Then   '指定されたものがフォルダの場合
+                If (GetAttr(fileStr) And vbDirectory) = vbDirectory Then   '指定されたものがフォルダの場合
                     If InStr(fileStr, "\") = 0 Then
                         allName = Split(fileStr, ":")
                         tempName = allName(UBound(allName)) & "\"
@@ -169,7 +168,7 @@ Module modFile
                 End If
 
             Else '親フォルダまで
-                If GetAttr(fileStr) = vbDirectory Then
+                If (GetAttr(fileStr) And vbDirectory) = vbDirectory Then
                     tempName = fileStr & "\"
                 Else
                     If InStr(fileStr, "\") = 0 Then
@@ -180,7 +179,7 @@ Module modFile
                                 tempName = tempName & ":" & allName(i)
                             Next i
                         End If
-                        tempName = fileStr & "\"
+                        tempName = tempName & "\"
                     Else
                         ' "C:\a\b.txt" gives "C:\a\".
                         allName = Split(fileStr, "\")

@@ -169,6 +169,10 @@ Public Class DrawingTest
         answerDialog(saved)
         f.MenuItem3.PerformClick()
         f.Hide()
+        '空の TABLES セクションがあり、開いたセクションの数だけ閉じる
+        Dim lines = File.ReadAllLines(saved)
+        Assert.Contains("TABLES", lines)
+        Assert.Equal(lines.Count(Function(l) l = "SECTION"), lines.Count(Function(l) l = "ENDSEC"))
         ec = 0
         Call New mainRead.clsMainRead().readDxf(saved)
         Assert.Equal(before.Length, ec)
@@ -182,15 +186,15 @@ Public Class DrawingTest
         Next
     End Sub
 
-    '閉じた POLYLINE（膨らみ -0.5）、0 度と 270 度をまたぐ弧、文字、画層・線種・色
+    '閉じた POLYLINE（膨らみ -0.5）、0 度と 270 度をまたぐ弧、膨らみ 1 と 2 の LWPOLYLINE、文字、画層・線種・色
     <Fact>
     Public Sub ReadDxfSplitsPolylinesAndKeepsArcsAndAttributes()
         ec = 0 : le = 0
         Call New mainRead.clsMainRead().readDxf(writeDxf(Path.Combine(Path.GetTempPath(), "i3-test-b.dxf"),
             "0|POLYLINE|8|P|6|DASHED|62|2|66|1|70|1|0|VERTEX|10|0|20|0|0|VERTEX|10|60|20|0|42|-0.5|0|VERTEX|10|60|20|40|0|SEQEND|" &
-            "0|ARC|10|30|20|-20|40|25|50|200|51|10|0|TEXT|10|5|20|6|40|2.5|1|ABC|"))
-        Assert.Equal(4, ec)
-        Assert.Equal({1, 2, 1, 2}, dxfElem.Take(4).Select(Function(d) d.fi).ToArray())
+            "0|ARC|10|30|20|-20|40|25|50|200|51|10|0|LWPOLYLINE|90|3|70|0|10|0|20|0|42|1|10|3|20|3|42|2|10|5|20|3|0|TEXT|10|5|20|6|40|2.5|1|ABC|"))
+        Assert.Equal(6, ec)
+        Assert.Equal({1, 2, 1, 2, 2, 2}, dxfElem.Take(6).Select(Function(d) d.fi).ToArray())
         Assert.Equal({60.0, 40.0, 0.0, 0.0}, {dxfElem(2).sx, dxfElem(2).sy, dxfElem(2).ex, dxfElem(2).ey})
         Assert.Equal("P", dxfElem(1).la) : Assert.Equal("DASHED", dxfElem(1).va) : Assert.Equal(2, dxfElem(1).co)
         '上向きの弦で時計回り：弧は左へ膨らみ、中心は右
@@ -198,6 +202,11 @@ Public Class DrawingTest
         Dim a = dxfElem(3)
         Assert.Equal(-160 * Math.PI / 180, a.sa, 6) : Assert.Equal(10 * Math.PI / 180, a.ea, 6)
         Assert.Equal({55.0, -45.0}, {Math.Round(a.tx, 6), Math.Round(a.by, 6)})
+        '反時計回りの弧は進む向きの右へ膨らむ：半円の中心は弦の中点、半円より大きい弧の中心は膨らむ側
+        Dim h = dxfElem(4), g = dxfElem(5)
+        Assert.Equal({1.5, 1.5, -135.0, 45.0}, {h.cx, h.cy, h.sa * 180 / pi, h.ea * 180 / pi}.Select(Function(v) Math.Round(v, 6)).ToArray())
+        Assert.Equal({4.0, 2.25, 1.25}, {g.cx, g.cy, g.ra}.Select(Function(v) Math.Round(v, 6)).ToArray())
+        Assert.Equal(4 * Math.Atan(2), g.ea - g.sa, 6)
         Assert.Equal(1, le) : Assert.Equal("ABC", letterCont(0).st)
         Assert.Equal("Dot", New Graphic.clsGraphic().indicPen(1).va)
     End Sub

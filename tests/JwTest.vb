@@ -36,7 +36,7 @@ Public Class JwTest
 
     <Fact>
     Public Sub StartFromJwReadsTempFile()
-        File.WriteAllText(dir & "\JWC_TEMP.TXT", "hq" & vbCrLf & "lc 2" & vbCrLf & " 0 0 100 0" & vbCrLf & "ci 50 0 20 0 180 1 0" & vbCrLf & "ci 50 0 5" & vbCrLf & "pt 10 10" & vbCrLf)
+        File.WriteAllText(dir & "\JWC_TEMP.TXT", "hq" & vbCrLf & "lc 2" & vbCrLf & " 0 0 100 0" & vbCrLf & "ci 50 0 20 0 180 1 0" & vbCrLf & "ci 50 0 5" & vbCrLf & "pt 10 10" & vbCrLf & "ch 5 50 20 0 sample" & vbCrLf)
         withJwFolder(Sub()
                          ec = 0
                          bootInfo = "jw"
@@ -49,6 +49,10 @@ Public Class JwTest
                          Assert.Equal(70.0, dxfElem(1).tx, 6)
                          Assert.Equal(20.0, dxfElem(1).ty, 6)
                          Assert.Equal(2, dxfElem(3).co)
+                         '表示した後も文字を書き戻す
+                         onModal(Sub(m) m.DialogResult = DialogResult.Cancel)
+                         click(f, "MenuItem22_Click")
+                         Assert.Equal("ch 5.000000 50.000000 20.000000 0.000000 sample", File.ReadAllLines(dir & "\JWC_TEMP.TXT").Last())
                      End Sub)
     End Sub
 

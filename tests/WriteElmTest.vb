@@ -125,7 +125,9 @@ Public Class WriteElmTest
 
     <Fact>
     Public Sub ZipperFromForm1CutsSpanFromMarkedEnd()
-        setDrawing(lin(0, 0, 100, 0), lin(20, -10, 20, 10), lin(70, 10, 70, -10))
+        Dim e2 = lin(70, 10, 70, -10)
+        e2.fi = 21  '加工でできた線分（ミシンの刃）も線分要素
+        setDrawing(lin(0, 0, 100, 0), lin(20, -10, 20, 10), e2)
         callF("MenuItem7_Click", Nothing, EventArgs.Empty)
         callF("lineOperate", CShort(0), False)
         callF("lineOperate", CShort(0), False)   '印を終点 (100, 0) へ
