@@ -468,11 +468,8 @@ Public Class Form1
         PictureBox1.Refresh()
         g = PictureBox1.CreateGraphics()
 
-        If drugEnd.x - drugSt.x >= 0 And drugEnd.y - drugSt.y >= 0 Then
-            g.DrawRectangle(System.Drawing.Pens.Cyan, drugSt.x, drugSt.y, drugEnd.x - drugSt.x, drugEnd.y - drugSt.y)
-        Else
-            g.DrawRectangle(System.Drawing.Pens.Cyan, Math.Min(drugSt.x, drugEnd.x), Math.Min(drugSt.y, drugEnd.y), Math.Abs(drugSt.x - drugEnd.x), Math.Abs(drugSt.y - drugEnd.y))
-        End If
+        ' The band starts at its top-left corner whichever way the mouse is dragged.
+        g.DrawRectangle(System.Drawing.Pens.Cyan, Math.Min(drugSt.x, drugEnd.x), Math.Min(drugSt.y, drugEnd.y), Math.Abs(drugSt.x - drugEnd.x), Math.Abs(drugSt.y - drugEnd.y))
         g.Dispose()
     End Sub
 
