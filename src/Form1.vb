@@ -514,7 +514,7 @@ Public Class Form1
             strFilePath = OpenFileDialog1.FileName
 
         End If
-        lineCount = CType(ComponentCalc.lineCount(strFilePath), Short)
+        lineCount = ComponentCalc.lineCount(strFilePath)
         Dim dammy As New mainRead.clsMainRead
         picData.hi = PictureBox1.Height
         picData.wi = PictureBox1.Width
@@ -635,10 +635,10 @@ Public Class Form1
         (ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '*****読みコマンド実行
         If bootInfo <> "" Then jwOpen()
-        Me.Top = CType(GetSetting(regName, "form_pos", "top", CType(10, String)), Integer)
-        Me.Left = CType(GetSetting(regName, "form_pos", "left", CType(10, String)), Integer)
-        Me.Width = CType(GetSetting(regName, "form_pos", "width", CType(600, String)), Integer)
-        Me.Height = CType(GetSetting(regName, "form_pos", "height", CType(400, String)), Integer)
+        Me.Top = GetSetting(regName, "form_pos", "top", 10)
+        Me.Left = GetSetting(regName, "form_pos", "left", 10)
+        Me.Width = GetSetting(regName, "form_pos", "width", 600)
+        Me.Height = GetSetting(regName, "form_pos", "height", 400)
         StatusBar1.Text = "図面データを読み込んでください"
         HScrollBar1.Enabled = False
         VScrollBar1.Enabled = False
@@ -692,10 +692,10 @@ Public Class Form1
         ' The position is saved only when the user confirms, and End stops the program right
         ' after.
         If result = MsgBoxResult.Ok Then
-            SaveSetting(regName, "form_pos", "top", CType(Me.Top, String))
-            SaveSetting(regName, "form_pos", "left", CType(Me.Left, String))
-            SaveSetting(regName, "form_pos", "width", CType(Me.Width, String))
-            SaveSetting(regName, "form_pos", "height", CType(Me.Height, String))
+            SaveSetting(regName, "form_pos", "top", Me.Top)
+            SaveSetting(regName, "form_pos", "left", Me.Left)
+            SaveSetting(regName, "form_pos", "width", Me.Width)
+            SaveSetting(regName, "form_pos", "height", Me.Height)
             '全てのデータを破棄します。
             End
         ElseIf writeif = False Then
@@ -996,9 +996,8 @@ Public Class Form1
                 Dim myFiler As New modFile.clsFiler
                 Dim jwwrite As New clsJw()
                 jwwrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
-                ' MsgBox returns 1 for OK.
                 d = MsgBox("アプリケーションを終了しますか？", MsgBoxStyle.OkCancel, "データを送りました")
-                If d = 1 Then
+                If d = MsgBoxResult.Ok Then
                     End
                 End If
             Case 5
@@ -1145,7 +1144,7 @@ Public Class Form1
         Dim result As Short
 
         result = MsgBox("アプリケーションを終了しますか？", MsgBoxStyle.OkCancel, "データを送りました")
-        If result = 1 Then
+        If result = MsgBoxResult.Ok Then
             End
         End If
     End Sub

@@ -185,7 +185,7 @@ Module commonCalc
 
                 Case cilPoitX - centerX = 0.0 And cilPoitY - centerY < 0.0
 
-                    ansAng = 4.7123889803834995
+                    ansAng = (pi * 2) - (pi / 2.0)
 
                 Case cilPoitX - centerX > 0.0 And cilPoitY - centerY < 0.0
 
@@ -247,7 +247,7 @@ Module commonCalc
 
                 Case cilPoitX - centerX = 0.0 And cilPoitY - centerY > 0.0
 
-                    ansAng = 4.7123889803834995
+                    ansAng = (pi * 2) - (pi / 2.0)
 
                 Case cilPoitX - centerX > 0.0 And cilPoitY - centerY > 0.0
 

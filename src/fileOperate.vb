@@ -31,7 +31,7 @@ Module fileOperate
                     ElseIf ants = 2 Then
                         ' DXF arc angles are in degrees, so sa and ea are converted from radians:
                         ' pi/2 becomes 90.
-                        Call writeArc(dxfElem(i).la, dxfElem(i).va, dxfElem(i).co, dxfElem(i).cx, dxfElem(i).cy, dxfElem(i).ra, dxfElem(i).sa * 180 / 3.141592653589, dxfElem(i).ea * 180 / 3.141592653589, myfileName)
+                        Call writeArc(dxfElem(i).la, dxfElem(i).va, dxfElem(i).co, dxfElem(i).cx, dxfElem(i).cy, dxfElem(i).ra, dxfElem(i).sa * 180 / pi, dxfElem(i).ea * 180 / pi, myfileName)
                     ElseIf ants = 3 Then
                         Call writeCircle(dxfElem(i).la, dxfElem(i).va, dxfElem(i).co, dxfElem(i).cx, dxfElem(i).cy, dxfElem(i).ra, myfileName)
                     End If
