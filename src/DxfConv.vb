@@ -10,19 +10,10 @@ Public Class clsDxfConv
     Public Function getArc(ByVal stpointX As Double, ByVal stpointY As Double, _
                             ByVal enpointX As Double, ByVal enpointY As Double, _
                             ByVal polyMount As Double) As threePntData
-        Dim cx As Double
-        Dim cy As Double
-        Dim sa As Double
-        Dim ea As Double
-        Dim ra As Double
         Dim ceX As Double
         Dim ceY As Double
         Dim ceXtmp As Double
         Dim ceYtmp As Double
-        Dim ans1X As Double
-        Dim ans1Y As Double
-        Dim ans2X As Double
-        Dim ans2Y As Double
         Dim itan As Double
         Dim ceTEX As Double
         Dim tblRset(7) As Double
@@ -339,9 +330,6 @@ Public Class clsDxfConv
         Dim pointalx As Double
         Dim pointaly As Double
         Dim zKakudo As Double
-        Dim zSyutenX As Double '座標値であることに注意
-        Dim zSyutenY As Double '座標値であることに注意
-        Dim vector As Double
         pointalx = Math.Abs(pointX - centpointX)
         pointaly = Math.Abs(pointY - centpointY)
 

@@ -676,7 +676,6 @@ Public Class Form1
             If bootInfo <> "" Then
                 result = MsgBox("編集中のデータを CAD に送りますか？", MsgBoxStyle.OkCancel, "確認")
                 If result = MsgBoxResult.Ok Then
-                    Dim myFiler As New modFile.clsFiler
                     Dim jwrite As New clsJw
                     jwrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
                     End
@@ -735,7 +734,6 @@ Public Class Form1
         Dim Title As String
         Dim Style As MsgBoxStyle
         Dim Response As MsgBoxResult
-        Dim myFiler As modFile.clsFiler
         Dim jwRead As clsJw
 
         '編集中
@@ -753,7 +751,6 @@ Public Class Form1
             dxfElem(i).se = False
         Next
         arrowRect = False
-        myFiler = New modFile.clsFiler
         jwRead = New clsJw
         ' The file name is fixed. Its folder comes from the registry key jwName.
         jwRead.readJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
@@ -993,7 +990,6 @@ Public Class Form1
                 Next
                 proccesFlg = 0
                 arrowRect = False
-                Dim myFiler As New modFile.clsFiler
                 Dim jwwrite As New clsJw()
                 jwwrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
                 d = MsgBox("アプリケーションを終了しますか？", MsgBoxStyle.OkCancel, "データを送りました")
@@ -1138,7 +1134,6 @@ Public Class Form1
         Next
         proccesFlg = 0
         arrowRect = False
-        Dim myFiler As New modFile.clsFiler
         Dim jwWrite As New clsJw
         jwWrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
         Dim result As Short

@@ -202,14 +202,10 @@ Module fileOperate
         ''' "7.000000" and "0.1234567" is rounded to "0.123457".
         ''' </summary>
         Public Function numberTrim(ByVal originNbr As String) As String
-            Dim [eNum], len_1 As Integer
-            Dim x1 As Double
+            Dim len_1 As Integer
             Dim dlen As Integer
             Dim mlen As Integer
-            Dim mnum As Double
-            Dim tempStr As String
             If InStr(originNbr, "E") <> 0 Then
-                [eNum] = InStr(originNbr, "E")
                 ' Exponent form is rounded half up to six decimals, so "1.5E-07" becomes 0 and
                 ' ends as "0.000000".
                 originNbr = Int(CDbl(originNbr) * 1000000 + 0.5) / 1000000
@@ -257,8 +253,6 @@ Module fileOperate
         Public Function fileCut(ByVal fileStr As String, ByVal cutFlg As Boolean, ByVal openMode As Boolean) As String
             Dim tempName As String
             Dim i As Integer
-            'デバック用
-            Dim tmp As Object
             Dim allName() As String
             If openMode = True Then
                 If cutFlg Then '名前のみ
@@ -300,9 +294,6 @@ Module fileOperate
                             allName = Split(fileStr, "\")
                             tempName = allName(0)
                             If UBound(allName) > 0 Then
-                                'デバック用
-                                tmp = UBound(allName)
-
                                 For i = 1 To UBound(allName) - 1
                                     tempName = tempName & "\" & allName(i)
                                 Next i
@@ -326,8 +317,6 @@ Module fileOperate
                     allName = Split(fileStr, "\")
                     tempName = allName(0)
                     If UBound(allName) > 0 Then
-                        'デバック用
-                        tmp = UBound(allName)
                         For i = 1 To UBound(allName) - 1
                             tempName = tempName & "\" & allName(i)
                         Next i

@@ -45,8 +45,7 @@ Module modFile
         End Function
 
         Public Function folderExist(ByVal folderName As String) As Boolean
-            Dim folderNama = folderName
-            If Directory.Exists(folderNama) Then
+            If Directory.Exists(folderName) Then
                 Return True
             Else
                 Return False
@@ -143,8 +142,6 @@ Module modFile
         Public Function fileCut(ByVal fileStr As String, ByVal cutFlg As Boolean) As String
             Dim tempName As String
             Dim i As Integer
-            'デバック用
-            Dim tmp As Object
             Dim allName() As String
 
             If cutFlg Then '名前のみ
@@ -185,8 +182,6 @@ Module modFile
                         allName = Split(fileStr, "\")
                         tempName = allName(0)
                         If UBound(allName) > 0 Then
-                            'デバック用
-                            tmp = UBound(allName)
                             For i = 1 To UBound(allName) - 1
                                 tempName = tempName & "\" & allName(i)
                             Next i
@@ -212,8 +207,6 @@ Module modFile
                 Case 2
                     gettimeStamp = File.GetLastAccessTime(fileName)
             End Select
-            'デバック用
-            Dim atmp As String = gettimeStamp
         End Function
 
         ''' <summary>
