@@ -294,7 +294,7 @@ Public Class clsDxfConv
             Exit Function
         End If
 
-        getArc.le = ciobj.LenghtL(stpointX, stpointY, enpointX, enpointY)
+        getArc.le = ciobj.LengthL(stpointX, stpointY, enpointX, enpointY)
         ' an is the chord's acute angle to the x axis, 0 to π/2, so the chord's direction is lost.
         getArc.an = ciobj.Khantei(Math.Abs(stpointY - enpointY), Math.Abs(stpointX - enpointX))
 

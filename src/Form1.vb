@@ -9,12 +9,12 @@ Public Class Form1
     ''' </summary>
     Private Declare Function HTMLHelp Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hwnd As Integer, ByVal lpHelpFile As String, ByVal wCommand As Integer, ByVal dwData As Integer) As Integer
     ''' <summary>
-    ''' arrowRect is set by the zoom command. startDrug stays True while the drag rectangle is open.
+    ''' arrowRect is set by the zoom command. startDrag stays True while the drag rectangle is open.
     ''' </summary>
     Public arrowRect As Boolean = False
-    Public startDrug As Boolean = False
+    Public startDrag As Boolean = False
     '描画オブジェクトの初期位置調整Struct
-    Private Structure shifPosElm
+    Private Structure shiftPosElm
         Dim tp As Single          '上_側へのシフト距離
         Dim le As Single          '左_側へのシフト距離
     End Structure
@@ -33,8 +33,8 @@ Public Class Form1
     ''' <summary>
     ''' Drag corners in picture box pixels.
     ''' </summary>
-    Private drugSt As rectPoint
-    Private drugEnd As rectPoint
+    Private dragSt As rectPoint
+    Private dragEnd As rectPoint
 
     ''' <summary>
     ''' Size of the whole drawing at the current zoom, in pixels. 0 by 0 marks the fitted view.
@@ -43,7 +43,7 @@ Public Class Form1
     ''' <summary>
     ''' Offsets are 0 or below. writeGraph and the scroll bars use their absolute value.
     ''' </summary>
-    Private shiftPos As shifPosElm
+    Private shiftPos As shiftPosElm
 
     '変更・追加
     Private objMainRead As New mainRead.clsMainRead
@@ -184,15 +184,15 @@ Public Class Form1
         ' element. arrowRect is cleared so each command allows one drag.
         If arrowRect Then
             Timer1.Enabled = True
-            startDrug = True
+            startDrag = True
             arrowRect = False
-            drugSt.x = e.X
-            drugSt.y = e.Y
+            dragSt.x = e.X
+            dragSt.y = e.Y
         Else
             '***クリックされた場所に存在する要素の算出
-            existNo = plotGraph.elmSearch(HScrollBar1.Value + e.X + cursorShihtX, VScrollBar1.Value + e.Y + cursorShihtY)
+            existNo = plotGraph.elmSearch(HScrollBar1.Value + e.X + cursorShiftX, VScrollBar1.Value + e.Y + cursorShiftY)
             '対象要素がみつかれば処理実行
-            If existNo < 0 Or proccesFlg = 0 Then Exit Sub
+            If existNo < 0 Or processFlg = 0 Then Exit Sub
             lineOperate(existNo, viewAngle)
         End If
 
@@ -207,17 +207,17 @@ Public Class Form1
         End If
 
     End Sub
-    Private Sub lineOperate(ByVal existNo As Short, ByVal whitchButton As Boolean)
+    Private Sub lineOperate(ByVal existNo As Short, ByVal whichButton As Boolean)
         Dim writeCls As New writeElm.clsWriteElm
 
         Dim Component As New mainRead.clsMainRead
         '#######################
         '###それぞれの処理の実行
         '#######################
-        If proccesFlg = 1 And dxfElem(existNo).fi - Int(dxfElem(existNo).fi / 10) * 10 <> 1 Then         'ジッパーで描画要素が直線要素でない場合
+        If processFlg = 1 And dxfElem(existNo).fi - Int(dxfElem(existNo).fi / 10) * 10 <> 1 Then         'ジッパーで描画要素が直線要素でない場合
             MsgBox("ジッパーに変換できるのは線分要素のみです", MsgBoxStyle.OkOnly, "要素が違います")
             Component.zeroModi()
-            Component.calcRaito()
+            Component.calcRatio()
             writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
             Exit Sub
         End If
@@ -227,22 +227,22 @@ Public Class Form1
         ' left clicks swap the marked end between start (se False) and end (se True). A right
         ' click on any selected element clears it. sc = 2 marks the elements picked for the
         ' running operation.
-        If dxfElem(existNo).sc = 0 And whitchButton = False Then              '選択された要素が未選択の場合
+        If dxfElem(existNo).sc = 0 And whichButton = False Then              '選択された要素が未選択の場合
             dxfElem(existNo).sc = 1                         'セレクト1つ目
             dxfElem(existNo).se = False                        'セレクトフラグ
-        ElseIf dxfElem(existNo).sc = 1 And dxfElem(existNo).se = False And whitchButton = False Then '選択された要素が選択されていてかつ始点である
+        ElseIf dxfElem(existNo).sc = 1 And dxfElem(existNo).se = False And whichButton = False Then '選択された要素が選択されていてかつ始点である
             dxfElem(existNo).se = True                         'セレクトフラグを終端に
-        ElseIf dxfElem(existNo).sc = 1 And dxfElem(existNo).se = True And whitchButton = False Then '選択された要素が選択されていてかつ終点である
+        ElseIf dxfElem(existNo).sc = 1 And dxfElem(existNo).se = True And whichButton = False Then '選択された要素が選択されていてかつ終点である
             dxfElem(existNo).se = False                        'セレクトフラグを始点に
-        ElseIf dxfElem(existNo).sc > 0 And whitchButton = True Then   '右クリックの時
+        ElseIf dxfElem(existNo).sc > 0 And whichButton = True Then   '右クリックの時
             dxfElem(existNo).sc = 0                         'セレクト0で未選択
             dxfElem(existNo).se = False                        'セレクトフラグはいらない
         End If
         ' A right click steps the zipper stage back by one, never below 0.
-        If whitchButton = True And zipMode > 0 Then zipMode -= 1
+        If whichButton = True And zipMode > 0 Then zipMode -= 1
 
         'ジッパーの処理
-        If proccesFlg = 1 And whitchButton = False Then
+        If processFlg = 1 And whichButton = False Then
             If zipMode = 0 Then         'ベースの要素番号 1つ目
                 zipElm.baseElm = existNo
                 StatusBar1.Text = "両端要素１を選択してください"
@@ -270,9 +270,9 @@ Public Class Form1
                 Me.Refresh()
                 zipperForm.ShowDialog(Me)
                 StatusBar1.Text = "作業を選択してください"
-                ' proccesDoFlg False after the dialog means it was cancelled, so every selection
+                ' processDoFlg False after the dialog means it was cancelled, so every selection
                 ' and the operation mode are reset.
-                If proccesDoFlg = False Then
+                If processDoFlg = False Then
                     StatusBar1.Text = "作業を選択ください"
                     initialStage()
                     Exit Sub
@@ -283,7 +283,7 @@ Public Class Form1
             End If
 
             'ミシン線の処理
-        ElseIf proccesFlg = 2 And whitchButton = False Then
+        ElseIf processFlg = 2 And whichButton = False Then
             Dim misForm As misLead
             misForm = New misLead
             Me.Refresh()
@@ -291,7 +291,7 @@ Public Class Form1
             dxfElem(existNo).se = False                'セレクトフラグはいらない
             writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
             misForm.ShowDialog(Me)
-            If proccesDoFlg = False Then
+            If processDoFlg = False Then
                 initialStage()
                 StatusBar1.Text = "作業を選択してください"
                 Exit Sub
@@ -304,7 +304,7 @@ Public Class Form1
             StatusBar1.Text = "作業を選択してください"
 
             'リード罫の処理
-        ElseIf proccesFlg = 3 And whitchButton = False Then
+        ElseIf processFlg = 3 And whichButton = False Then
             Dim RedForm As misLead
             RedForm = New misLead
             Me.Refresh()
@@ -312,7 +312,7 @@ Public Class Form1
             dxfElem(existNo).se = False                'セレクトフラグはいらない
             writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
             RedForm.ShowDialog(Me)
-            If proccesDoFlg = False Then
+            If processDoFlg = False Then
                 initialStage()
                 StatusBar1.Text = "作業を選択してください"
                 Exit Sub
@@ -322,7 +322,7 @@ Public Class Form1
         End If
         ' Display data is rebuilt after every change, before the redraw.
         Component.zeroModi()
-        Component.calcRaito()
+        Component.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
     End Sub
 
@@ -338,17 +338,17 @@ Public Class Form1
         Next i
         Dim CallRead As New mainRead.clsMainRead
         CallRead.zeroModi()
-        CallRead.calcRaito()
+        CallRead.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
-        proccesFlg = 0
+        processFlg = 0
         zipMode = 0
     End Sub
 
     Private Sub PictureBox1_MouseMove _
       (ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
-        If startDrug Then
-            drugEnd.x = e.X
-            drugEnd.y = e.Y
+        If startDrag Then
+            dragEnd.x = e.X
+            dragEnd.y = e.Y
         End If
     End Sub
 
@@ -358,12 +358,12 @@ Public Class Form1
         Dim startY As Single
         Dim endX As Single
         Dim endY As Single
-        Dim verticalColc As Single
-        Dim horizonColc As Single
+        Dim verticalCalc As Single
+        Dim horizonCalc As Single
 
-        If startDrug Then
+        If startDrag Then
             Timer1.Enabled = False
-            startDrug = False
+            startDrag = False
             PictureBox1.Refresh()
             ' Zero size marks the fitted view, so the first zoom takes the picture box itself as
             ' the current drawing size.
@@ -372,22 +372,22 @@ Public Class Form1
                 curBorSize.he = PictureBox1.Height
             End If
             ''Cの場合と異なり始点が左上で終点が右下にマウスを動かされるとは限らないので条件分岐
-            If e.X > drugSt.x Then
-                startX = drugSt.x
+            If e.X > dragSt.x Then
+                startX = dragSt.x
                 endX = e.X
-            ElseIf e.X < drugSt.x Then
+            ElseIf e.X < dragSt.x Then
                 startX = e.X
-                endX = drugSt.x
-            ElseIf e.X = drugSt.x Then
+                endX = dragSt.x
+            ElseIf e.X = dragSt.x Then
                 Exit Sub
             End If
-            If e.Y > drugSt.y Then
-                startY = drugSt.y
+            If e.Y > dragSt.y Then
+                startY = dragSt.y
                 endY = e.Y
-            ElseIf e.Y < drugSt.y Then
+            ElseIf e.Y < dragSt.y Then
                 startY = e.Y
-                endY = drugSt.y
-            ElseIf e.Y = drugSt.y Then
+                endY = dragSt.y
+            ElseIf e.Y = dragSt.y Then
                 Exit Sub
             End If
             ' ratio is the total magnification against the fitted view, and the rectangle side
@@ -400,8 +400,8 @@ Public Class Form1
                 ratio = curBorSize.wi / (endX - startX)
             End If
             '矩形の中心点を計算
-            verticalColc = (Math.Abs(shiftPos.tp) + ((startY + endY) / 2)) / curBorSize.he
-            horizonColc = (Math.Abs(shiftPos.le) + ((startX + endX) / 2)) / curBorSize.wi
+            verticalCalc = (Math.Abs(shiftPos.tp) + ((startY + endY) / 2)) / curBorSize.he
+            horizonCalc = (Math.Abs(shiftPos.le) + ((startX + endX) / 2)) / curBorSize.wi
             If ratio = 1 Then
                 shiftPos.tp = 0
                 shiftPos.le = 0
@@ -410,14 +410,14 @@ Public Class Form1
             curBorSize.wi = PictureBox1.Width * ratio
 
             '高さ補正
-            shiftPos.tp = PictureBox1.Height / 2 - (curBorSize.he * verticalColc)
+            shiftPos.tp = PictureBox1.Height / 2 - (curBorSize.he * verticalCalc)
             If shiftPos.tp > 0 Then
                 shiftPos.tp = 0
             ElseIf shiftPos.tp < PictureBox1.Height - curBorSize.he Then
                 shiftPos.tp = PictureBox1.Height - curBorSize.he
             End If
             '幅補正
-            shiftPos.le = PictureBox1.Width / 2 - (curBorSize.wi * horizonColc)
+            shiftPos.le = PictureBox1.Width / 2 - (curBorSize.wi * horizonCalc)
             If shiftPos.le > 0 Then
                 shiftPos.le = 0
             ElseIf shiftPos.le < PictureBox1.Width - curBorSize.wi Then
@@ -448,7 +448,7 @@ Public Class Form1
 
         Dim CallRead As New mainRead.clsMainRead
         CallRead.zeroModi()
-        CallRead.calcRaito()
+        CallRead.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
     End Sub
 
@@ -460,16 +460,16 @@ Public Class Form1
 
         ' The timer ticks every 50 ms. The static copy of the last drawn corner skips repainting
         ' while the mouse is still, so the band does not flicker.
-        If drugEnd.x = d.x And drugEnd.y = d.y Then Exit Sub
-        d.x = drugEnd.x
-        d.y = drugEnd.y
+        If dragEnd.x = d.x And dragEnd.y = d.y Then Exit Sub
+        d.x = dragEnd.x
+        d.y = dragEnd.y
         ' Refresh erases the previous band. The new one is drawn straight on the control, not into
         ' the image, so it is gone after the next redraw.
         PictureBox1.Refresh()
         g = PictureBox1.CreateGraphics()
 
         ' The band starts at its top-left corner whichever way the mouse is dragged.
-        g.DrawRectangle(System.Drawing.Pens.Cyan, Math.Min(drugSt.x, drugEnd.x), Math.Min(drugSt.y, drugEnd.y), Math.Abs(drugSt.x - drugEnd.x), Math.Abs(drugSt.y - drugEnd.y))
+        g.DrawRectangle(System.Drawing.Pens.Cyan, Math.Min(dragSt.x, dragEnd.x), Math.Min(dragSt.y, dragEnd.y), Math.Abs(dragSt.x - dragEnd.x), Math.Abs(dragSt.y - dragEnd.y))
         g.Dispose()
     End Sub
 
@@ -515,7 +515,7 @@ Public Class Form1
 
         End If
         lineCount = ComponentCalc.lineCount(strFilePath)
-        Dim dammy As New mainRead.clsMainRead
+        Dim CallRead As New mainRead.clsMainRead
         picData.hi = PictureBox1.Height
         picData.wi = PictureBox1.Width
         ' A cancelled dialog leaves strFilePath as Nothing, which VB compares equal to "".
@@ -529,10 +529,10 @@ Public Class Form1
         le = 0
         ec = 0
         grCounter = 0
-        proccesFlg = 0
-        proccesDoFlg = False
+        processFlg = 0
+        processDoFlg = False
         zipMode = 0
-        dammy.readDxf(strFilePath)
+        CallRead.readDxf(strFilePath)
         ' These must follow readDxf, since they size the arrays from ec and le. With a count of 0
         ' the bound -1 gives an empty array.
         ReDim Preserve grElm(ec - 1)
@@ -543,7 +543,7 @@ Public Class Form1
         ReDim Preserve regrLetterCont(le - 1)
 
 
-        dammy.zeroModi()
+        CallRead.zeroModi()
         graphicFit()                    '前の図面の拡大・スクロールを戻して全体を表示
         StatusBar1.Text = "作業を選択してください"
 
@@ -612,7 +612,7 @@ Public Class Form1
     ''' size, and ratio = 1 means no magnification.
     ''' </summary>
     Private Sub graphicFit()
-        startDrug = False
+        startDrag = False
         HScrollBar1.Value = 0
         VScrollBar1.Value = 0
         HScrollBar1.Enabled = False
@@ -625,7 +625,7 @@ Public Class Form1
         '*****読みコマンド実行
         Dim CallRead As New mainRead.clsMainRead
         CallRead.zeroModi()
-        CallRead.calcRaito()
+        CallRead.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
     End Sub
 
@@ -659,7 +659,7 @@ Public Class Form1
         '描画内容の表示位置を算出するマージン値とスケール表示の調整
         Dim CallRead As New mainRead.clsMainRead
         CallRead.zeroModi()
-        CallRead.calcRaito()
+        CallRead.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
     End Sub
 
@@ -789,14 +789,14 @@ Public Class Form1
             dxfElem(i).sc = 0
             dxfElem(i).se = False
         Next
-        proccesFlg = 0
+        processFlg = 0
         arrowRect = False
         fileOpen()
     End Sub
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
-        dxfWite()
+        dxfWrite()
     End Sub
-    Private Sub dxfWite()
+    Private Sub dxfWrite()
         Dim i As Short
 
         ' Nothing is saved when no element is loaded. Otherwise selections and mode are cleared
@@ -810,7 +810,7 @@ Public Class Form1
             dxfElem(i).sc = 0
             dxfElem(i).se = False
         Next
-        proccesFlg = 0
+        processFlg = 0
         arrowRect = False
         saveFile()
     End Sub
@@ -821,7 +821,7 @@ Public Class Form1
             Exit Sub
         End If
         initialStage()
-        proccesFlg = 2
+        processFlg = 2
         StatusBar1.Text = "ミシンに加工する要素を選択してください"
     End Sub
 
@@ -831,7 +831,7 @@ Public Class Form1
             Exit Sub
         End If
         initialStage()
-        proccesFlg = 3
+        processFlg = 3
         StatusBar1.Text = "リード罫に加工する要素を選択してください"
     End Sub
 
@@ -845,7 +845,7 @@ Public Class Form1
             StatusBar1.Text = "まず、データを読み込んでください"
             Exit Sub
         End If
-        proccesFlg = 1
+        processFlg = 1
         StatusBar1.Text = "ジッパー加工する要素を選択してください"
 
     End Sub
@@ -916,7 +916,7 @@ Public Class Form1
             '*****読みコマンド実行
             Dim CallRead As New mainRead.clsMainRead
             CallRead.zeroModi()
-            CallRead.calcRaito()
+            CallRead.calcRatio()
             writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
         End If
     End Sub
@@ -934,17 +934,17 @@ Public Class Form1
             Exit Sub
         End If
         StatusBar1.Text = "トンボ罫を作成します"
-        ' proccesFlg is 4 while the dialog is open. The same misLead dialog serves register marks.
-        proccesFlg = 4
+        ' processFlg is 4 while the dialog is open. The same misLead dialog serves register marks.
+        processFlg = 4
         misForm = New misLead
         Me.Refresh()
         misForm.ShowDialog(Me)
-        If proccesDoFlg = False Then
-            proccesFlg = 0
+        If processDoFlg = False Then
+            processFlg = 0
             Exit Sub
         End If
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
-        proccesFlg = 0
+        processFlg = 0
         StatusBar1.Text = "作業を選択ください"
         writeCls = New writeElm.clsWriteElm
         writeCls.writeMarker()
@@ -952,12 +952,12 @@ Public Class Form1
         '*****読みコマンド実行
         Dim CallRead As New mainRead.clsMainRead
         CallRead.zeroModi()
-        CallRead.calcRaito()
+        CallRead.calcRatio()
         writeGraph(System.Math.Abs(shiftPos.le), System.Math.Abs(shiftPos.tp))
     End Sub
     Private Sub MenuItem20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem20.Click
         initialStage()
-        proccesFlg = 0
+        processFlg = 0
         StatusBar1.Text = "作業を選択してください"
     End Sub
 
@@ -976,7 +976,7 @@ Public Class Form1
                 dxfOpen()
 
             Case 2
-                dxfWite()
+                dxfWrite()
             Case 3
                 hpglWrite()
             Case 4
@@ -988,7 +988,7 @@ Public Class Form1
                     dxfElem(i).sc = 0
                     dxfElem(i).se = False
                 Next
-                proccesFlg = 0
+                processFlg = 0
                 arrowRect = False
                 Dim jwwrite As New clsJw()
                 jwwrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")
@@ -1012,7 +1012,7 @@ Public Class Form1
 
             Case 9
                 initialStage()
-                proccesFlg = 0
+                processFlg = 0
                 StatusBar1.Text = "作業を選択してください"
             Case 10
                 If ec = 0 Then
@@ -1020,7 +1020,7 @@ Public Class Form1
                     Exit Sub
                 End If
                 initialStage()
-                proccesFlg = 2
+                processFlg = 2
                 StatusBar1.Text = "ミシンに加工する要素を選択してください"
             Case 11
                 If ec = 0 Then
@@ -1029,7 +1029,7 @@ Public Class Form1
                 End If
                 initialStage()
 
-                proccesFlg = 3
+                processFlg = 3
                 StatusBar1.Text = "リード罫に加工する要素を選択してください"
             Case 12
                 If ec = 0 Then
@@ -1037,7 +1037,7 @@ Public Class Form1
                     Exit Sub
                 End If
                 initialStage()
-                proccesFlg = 1
+                processFlg = 1
                 StatusBar1.Text = "ジッパー加工する要素を選択してください"
             Case 13
                 makeTombo()
@@ -1132,7 +1132,7 @@ Public Class Form1
             dxfElem(i).sc = 0
             dxfElem(i).se = False
         Next
-        proccesFlg = 0
+        processFlg = 0
         arrowRect = False
         Dim jwWrite As New clsJw
         jwWrite.writeJw(GetSetting(regName, "Path", "jwName") + "\JWC_TEMP.TXT")

@@ -126,14 +126,14 @@ Module Graphic
                     With regrElm(i)
                         Select Case kind
                             Case 0
-                                d = calc.LenghtL(x, y, .sx, .sy)
+                                d = calc.LengthL(x, y, .sx, .sy)
                             Case 1
                                 d = lineDist(x, y, .sx, .sy, .ex, .ey)
                             Case 2, 3
                                 r = .rw / 2
                                 cx = .rx + r
                                 cy = .ry + r
-                                d = Math.Abs(calc.LenghtL(x, y, cx, cy) - r)
+                                d = Math.Abs(calc.LengthL(x, y, cx, cy) - r)
                                 If kind = 2 Then
                                     '弧の範囲外なら端点までの距離。角度は sa から 1 周の内へ（sa は -2π 以上）
                                     ang = calc.grCalcAng(cx, cy, x, y) - pi * 2
@@ -141,7 +141,7 @@ Module Graphic
                                         ang += pi * 2
                                     Loop
                                     If ang > dxfElem(i).ea Then
-                                        d = Math.Min(calc.LenghtL(x, y, .sx, .sy), calc.LenghtL(x, y, .ex, .ey))
+                                        d = Math.Min(calc.LengthL(x, y, .sx, .sy), calc.LengthL(x, y, .ex, .ey))
                                     End If
                                 End If
                             Case Else
@@ -161,7 +161,7 @@ Module Graphic
             Dim l2 As Double = (x2 - x1) ^ 2 + (y2 - y1) ^ 2
             Dim t As Double = 0
             If l2 > 0 Then t = Math.Max(0, Math.Min(1, ((x - x1) * (x2 - x1) + (y - y1) * (y2 - y1)) / l2))
-            Return calc.LenghtL(x, y, x1 + t * (x2 - x1), y1 + t * (y2 - y1))
+            Return calc.LengthL(x, y, x1 + t * (x2 - x1), y1 + t * (y2 - y1))
         End Function
     End Class
 End Module

@@ -20,9 +20,9 @@ Module commonCalc
 
         '矩形サーチを行う。
         '(引数, 変数, 開始線分, 終了線分),(返り値)
-        Public Function ruberCalc(ByVal stNum As Integer, ByVal enNum As Integer) As limAeraElm
+        Public Function ruberCalc(ByVal stNum As Integer, ByVal enNum As Integer) As limAreaElm
 
-            Dim exchangeVal As limAeraElm
+            Dim exchangeVal As limAreaElm
 
             Dim tmpi As Integer
 
@@ -83,7 +83,7 @@ Module commonCalc
 
         '直線の長さを導く。
         '(引数, 変数, 始点ｘ,始点ｙ,終点ｘ,終点ｙ),(返り値)
-        Public Function LenghtL(ByVal sitenx As Double, ByVal siteny As Double, ByVal syutenx As Double, ByVal syuteny As Double) As Double
+        Public Function LengthL(ByVal sitenx As Double, ByVal siteny As Double, ByVal syutenx As Double, ByVal syuteny As Double) As Double
 
             Return Math.Sqrt(Math.Pow(syutenx - sitenx, 2.0) + Math.Pow(siteny - syuteny, 2.0))
 
@@ -91,7 +91,7 @@ Module commonCalc
 
         '弧の長さを導く。
         '(引数, 変数, 始角, 終角, 半径),(返り値, 弧長)
-        Public Function LenghtARC(ByVal Sikaku As Double, ByVal Syukaku As Double, ByVal Hankei As Double) As Double
+        Public Function LengthARC(ByVal Sikaku As Double, ByVal Syukaku As Double, ByVal Hankei As Double) As Double
 
             ' When the start angle exceeds the end angle the arc passes through 0, so one full
             ' turn is taken off the start. Sikaku 3π/2, Syukaku π/2 and Hankei 2 give a sweep of π
@@ -258,7 +258,7 @@ Module commonCalc
         End Function
 
         '矩形サーチを行う（弧）
-        Public Function rectangSearchA(ByVal centPointX As Double, ByVal cetPointY As Double, ByVal radVal As Double, ByVal stAng As Double, ByVal enAng As String) As rectPoint
+        Public Function rectangSearchA(ByVal centPointX As Double, ByVal centPointY As Double, ByVal radVal As Double, ByVal stAng As Double, ByVal enAng As String) As rectPoint
             Dim i As Short
             Dim j As Short
             Dim axAng As Double
@@ -423,13 +423,13 @@ Module commonCalc
 
         '矩形サーチを行う。(円を含む)
         '(引数, 変数, 中心点x, 中心点y, 半径),(返り値)
-        Public Function rectangSearchC(ByVal centPointX As Double, ByVal cetPointY As Double, ByVal radVal As Double) As rectPoint
+        Public Function rectangSearchC(ByVal centPointX As Double, ByVal centPointY As Double, ByVal radVal As Double) As rectPoint
 
             '返り値に代入する
             rectangSearchC.bx = centPointX - radVal
-            rectangSearchC.by = cetPointY - radVal
+            rectangSearchC.by = centPointY - radVal
             rectangSearchC.tx = centPointX + radVal
-            rectangSearchC.ty = cetPointY + radVal
+            rectangSearchC.ty = centPointY + radVal
 
         End Function
 

@@ -39,10 +39,10 @@ Module fileOperate
             Next i
             Call writeFooter(myfileName)
         End Sub
-        Private Sub writeHeader(ByVal fileNmae As String)
+        Private Sub writeHeader(ByVal fileName As String)
             ' False overwrites any existing file. The extents and limits are fixed at 0,0 to
             ' 1540,1120 whatever the entities span.
-            Dim filewriter As New StreamWriter(fileNmae, False, System.Text.Encoding.Default)
+            Dim filewriter As New StreamWriter(fileName, False, System.Text.Encoding.Default)
             ' Only this first write lacks a leading vbCrLf; every later write starts with one, so
             ' the file ends without a line break.
             filewriter.Write("  0")
@@ -102,14 +102,14 @@ Module fileOperate
             filewriter.Close()
         End Sub
 
-        Private Sub writePoint(ByVal Layor As String, ByVal Varaiety As String, ByVal Color As Integer, ByVal firstX As Double, ByVal firstY As Double, ByVal fileNmae As String)
+        Private Sub writePoint(ByVal Layer As String, ByVal Variety As String, ByVal Color As Integer, ByVal firstX As Double, ByVal firstY As Double, ByVal fileName As String)
             ' Group 8 holds the layer, 6 the linetype and 62 the color number.
-            Dim filewriter As New StreamWriter(fileNmae, True, System.Text.Encoding.Default)
+            Dim filewriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
             filewriter.Write(vbCrLf & "POINT")
             filewriter.Write(vbCrLf & "  8")
-            filewriter.Write(vbCrLf & Layor)
+            filewriter.Write(vbCrLf & Layer)
             filewriter.Write(vbCrLf & "  6")
-            filewriter.Write(vbCrLf & Varaiety)
+            filewriter.Write(vbCrLf & Variety)
             filewriter.Write(vbCrLf & " 62")
             filewriter.Write(vbCrLf & "     " & Trim(Str(Color)))
             filewriter.Write(vbCrLf & " 10")
@@ -123,13 +123,13 @@ Module fileOperate
 
         End Sub
 
-        Private Sub writeLine(ByVal Layor As String, ByVal Varaiety As String, ByVal Color As Integer, ByVal firstX As Double, ByVal firstY As Double, ByVal secondX As Double, ByVal secondY As Double, ByVal fileNmae As String)
-            Dim filewriter As New StreamWriter(fileNmae, True, System.Text.Encoding.Default)
+        Private Sub writeLine(ByVal Layer As String, ByVal Variety As String, ByVal Color As Integer, ByVal firstX As Double, ByVal firstY As Double, ByVal secondX As Double, ByVal secondY As Double, ByVal fileName As String)
+            Dim filewriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
             filewriter.Write(vbCrLf & "LINE")
             filewriter.Write(vbCrLf & "  8")
-            filewriter.Write(vbCrLf & Layor)
+            filewriter.Write(vbCrLf & Layer)
             filewriter.Write(vbCrLf & "  6")
-            filewriter.Write(vbCrLf & Varaiety)
+            filewriter.Write(vbCrLf & Variety)
             filewriter.Write(vbCrLf & " 62")
             filewriter.Write(vbCrLf & "     " & Trim(Str(Color)))
             filewriter.Write(vbCrLf & " 10")
@@ -144,13 +144,13 @@ Module fileOperate
             filewriter.Close()
         End Sub
 
-        Public Sub writeCircle(ByVal Layor As String, ByVal Varaiety As String, ByVal Color As Integer, ByVal centpointX As Double, ByVal centpointY As Double, ByVal c_Rad As Double, ByVal fileNmae As String)
-            Dim filewriter As New StreamWriter(fileNmae, True, System.Text.Encoding.Default)
+        Public Sub writeCircle(ByVal Layer As String, ByVal Variety As String, ByVal Color As Integer, ByVal centpointX As Double, ByVal centpointY As Double, ByVal c_Rad As Double, ByVal fileName As String)
+            Dim filewriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
             filewriter.Write(vbCrLf & "CIRCLE")
             filewriter.Write(vbCrLf & "  8")
-            filewriter.Write(vbCrLf & Layor)
+            filewriter.Write(vbCrLf & Layer)
             filewriter.Write(vbCrLf & "  6")
-            filewriter.Write(vbCrLf & Varaiety)
+            filewriter.Write(vbCrLf & Variety)
             filewriter.Write(vbCrLf & " 62")
             filewriter.Write(vbCrLf & "     " & Trim(Str(Color)))
             filewriter.Write(vbCrLf & " 10")
@@ -163,14 +163,14 @@ Module fileOperate
             filewriter.Close()
         End Sub
 
-        Private Sub writeArc(ByVal Layor As String, ByVal Varaiety As String, ByVal Color As Integer, ByVal centpointX As Double, ByVal centpointY As Double, ByVal c_Rad As Double, ByVal a_Sta As Double, ByVal a_End As Double, ByVal fileNmae As String)
-            Dim filewriter As New StreamWriter(fileNmae, True, System.Text.Encoding.Default)
+        Private Sub writeArc(ByVal Layer As String, ByVal Variety As String, ByVal Color As Integer, ByVal centpointX As Double, ByVal centpointY As Double, ByVal c_Rad As Double, ByVal a_Sta As Double, ByVal a_End As Double, ByVal fileName As String)
+            Dim filewriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
 
             filewriter.Write(vbCrLf & "ARC")
             filewriter.Write(vbCrLf & "  8")
-            filewriter.Write(vbCrLf & Layor)
+            filewriter.Write(vbCrLf & Layer)
             filewriter.Write(vbCrLf & "  6")
-            filewriter.Write(vbCrLf & Varaiety)
+            filewriter.Write(vbCrLf & Variety)
             filewriter.Write(vbCrLf & " 62")
             filewriter.Write(vbCrLf & "     " & Trim(Str(Color)))
             filewriter.Write(vbCrLf & " 10")
@@ -187,8 +187,8 @@ Module fileOperate
             filewriter.Close()
         End Sub
 
-        Public Sub writeFooter(ByVal fileNmae As String)
-            Dim filewriter As New StreamWriter(fileNmae, True, System.Text.Encoding.Default)
+        Public Sub writeFooter(ByVal fileName As String)
+            Dim filewriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
             ' This ENDSEC closes ENTITIES and follows the "  0" left by the header or the last
             ' entity.
             filewriter.Write(vbCrLf & "ENDSEC")

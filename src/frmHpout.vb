@@ -35,9 +35,9 @@ Public Class frmHpout
                     ElseIf ants = 1 Then
                         hp.Append("PU" & hpStep(.sx, st) & "," & hpStep(.sy, st) & ";PD" & hpStep(.ex, st) & "," & hpStep(.ey, st) & ";" & vbCrLf)
                     ElseIf ants = 2 Then
-                        '開始角から反時計回り（0 度をまたぐ弧は LenghtARC が一周分を補う）
+                        '開始角から反時計回り（0 度をまたぐ弧は LengthARC が一周分を補う）
                         hp.Append("PU" & hpStep(.cx + .ra * Math.Cos(.sa), st) & "," & hpStep(.cy + .ra * Math.Sin(.sa), st) & ";PD;AA" _
-                            & hpStep(.cx, st) & "," & hpStep(.cy, st) & "," & Trim(Str(Math.Round(calc.LenghtARC(.sa, .ea, 1.0) * 180 / pi, 3))) & ";" & vbCrLf)
+                            & hpStep(.cx, st) & "," & hpStep(.cy, st) & "," & Trim(Str(Math.Round(calc.LengthARC(.sa, .ea, 1.0) * 180 / pi, 3))) & ";" & vbCrLf)
                     ElseIf ants = 3 Then
                         hp.Append("PU" & hpStep(.cx + .ra, st) & "," & hpStep(.cy, st) & ";PD;AA" & hpStep(.cx, st) & "," & hpStep(.cy, st) & ",360;" & vbCrLf)
                     End If

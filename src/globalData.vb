@@ -50,7 +50,7 @@ Module globalData
     End Structure
 
     '外接矩形（ruberCalc の返り値）
-    Public Structure limAeraElm
+    Public Structure limAreaElm
         Dim ax As Double
         Dim ay As Double
         Dim ix As Double
@@ -93,15 +93,15 @@ Module globalData
     Public grLetterCont() As grData
     Public regrLetterCont() As grData
     Public grCounter As Integer         '作業回数
-    Public proccesFlg As Short          '0:なし 1:ジッパー 2:ミシン 3:リード罫 4:トンボ
-    Public proccesDoFlg As Boolean      'ダイアログで OK
+    Public processFlg As Short          '0:なし 1:ジッパー 2:ミシン 3:リード罫 4:トンボ
+    Public processDoFlg As Boolean      'ダイアログで OK
     Public zipMode As Short
     Public zipElm As zipData
     Public picData As picSizeData
     Public ratio As Single = 1          '表示倍率（1:フィット）
     Public Const regName As String = "vbn169"
-    Public cursorShihtX As Integer = 0
-    Public cursorShihtY As Integer = 0
+    Public cursorShiftX As Integer = 0
+    Public cursorShiftY As Integer = 0
     Public bootInfo As String = ""      'コマンドライン
 
     Public Sub Main()

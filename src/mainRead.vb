@@ -234,7 +234,7 @@ Module mainRead
 
         '図面全体をピクチャボックスに合わせる縮尺と原点を求め、全要素の表示データを作る
         Public Sub zeroModi()
-            Dim area As limAeraElm
+            Dim area As limAreaElm
             Dim aw As Double = Math.Max(picData.wi - fitMargin * 2, 1)
             Dim ah As Double = Math.Max(picData.hi - fitMargin * 2, 1)
             ReDim Preserve grElm(ec - 1)
@@ -253,11 +253,11 @@ Module mainRead
             '中央に置く（y は下向き）
             fitOrgX = (picData.wi - area.rw * fitScale) / 2 - area.ix * fitScale
             fitOrgY = (picData.hi + area.rh * fitScale) / 2 + area.iy * fitScale
-            calcRaito()
+            calcRatio()
         End Sub
 
         '表示データ（grElm：フィット、regrElm：その ratio 倍）を作り直す
-        Public Sub calcRaito()
+        Public Sub calcRatio()
             Dim plotGraph As New Graphic.clsGraphic
             Dim i As Integer
             For i = 0 To ec - 1

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 ''' <summary>
-''' Values for perforation (proccesFlg 2), lead rule (3) and register marks (4). Each kind keeps
+''' Values for perforation (processFlg 2), lead rule (3) and register marks (4). Each kind keeps
 ''' its two values in its own registry section, which clsWriteElm reads.
 ''' </summary>
 Public Class misLead
@@ -14,7 +14,7 @@ Public Class misLead
 
     '加工の種類ごとの保存先
     Private Function secName() As String
-        Select Case proccesFlg
+        Select Case processFlg
             Case 3
                 Return "lead"
             Case 4
@@ -26,8 +26,8 @@ Public Class misLead
 
     Private Sub misLead_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '×で閉じたときも取消
-        proccesDoFlg = False
-        Select Case proccesFlg
+        processDoFlg = False
+        Select Case processFlg
             Case 3
                 Me.Text = "リード罫"
             Case 4
@@ -47,12 +47,12 @@ Public Class misLead
         End If
         SaveSetting(regName, secName(), "length", TextBox1.Text)
         SaveSetting(regName, secName(), "space", TextBox2.Text)
-        proccesDoFlg = True
+        processDoFlg = True
         Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        proccesDoFlg = False
+        processDoFlg = False
         Me.Close()
     End Sub
 End Class

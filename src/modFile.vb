@@ -31,10 +31,10 @@ Module modFile
         ''' CreateDirectory also creates missing parent folders and succeeds when the folder already
         ''' exists, so True means the folder is there, not that it is new.
         ''' </summary>
-        Public Function makeFolder(ByVal folderNama As String) As Boolean
+        Public Function makeFolder(ByVal folderName As String) As Boolean
             Dim fext As Boolean = True
             Try
-                Directory.CreateDirectory(folderNama)
+                Directory.CreateDirectory(folderName)
                 ' returns a System.IO.DirectoryInfo object.
             Catch err As Exception
                 fext = False
@@ -53,27 +53,27 @@ Module modFile
         End Function
 
 
-        Public Sub delFolder(ByVal folderNmae As String)
+        Public Sub delFolder(ByVal folderName As String)
             Try
                 ' The non-recursive delete succeeds only on an empty folder. Any exception here,
                 ' not only a non-empty folder, leads to the recursive delete, whose own exception
                 ' is not caught.
-                Directory.Delete(folderNmae)
+                Directory.Delete(folderName)
                 MessageBox.Show("空フォルダを削除しました")
             Catch err As Exception
                 MessageBox.Show(err.Message)
-                Directory.Delete(folderNmae, True)
+                Directory.Delete(folderName, True)
                 MessageBox.Show("フォルダ及びフォルダ内を全て削除しました")
             End Try
 
         End Sub
 
-        Public Sub copyFolder(ByVal fromfolderNmae As String, ByVal tofolderNmae As String)
+        Public Sub copyFolder(ByVal fromfolderName As String, ByVal tofolderName As String)
             Dim fileSys As New FileSystemObject
             ' With a trailing backslash CopyFolder treats the target as an existing folder and
             ' copies the source into it as a subfolder, so the target is created first.
-            System.IO.Directory.CreateDirectory(tofolderNmae & "\")
-            fileSys.CopyFolder(fromfolderNmae, tofolderNmae & "\", True) 'True : ファイルを上書き
+            System.IO.Directory.CreateDirectory(tofolderName & "\")
+            fileSys.CopyFolder(fromfolderName, tofolderName & "\", True) 'True : ファイルを上書き
         End Sub
 
         Public Sub moveFolder(ByVal sourceFolder As String, ByVal destinationFolder As String)

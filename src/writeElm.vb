@@ -4,7 +4,7 @@ Module writeElm
     ''' <summary>
     ''' Processing steps. Each step counts grCounter up, hides at most one element with
     ''' gr = -grCounter and appends its pieces at the end of dxfElem with gr = grCounter. The tens
-    ''' digit of a piece's fi is its kind, as proccesFlg numbers them: 1 zipper, 2 perforation,
+    ''' digit of a piece's fi is its kind, as processFlg numbers them: 1 zipper, 2 perforation,
     ''' 3 lead rule, 4 register mark. The values come from the dialogs through the registry.
     ''' </summary>
     Public Class clsWriteElm
@@ -24,14 +24,14 @@ Module writeElm
             If kind = "lead" Then kindNo = 30
             Select Case shape
                 Case 1
-                    allLen = calc.LenghtL(dxfElem(n).sx, dxfElem(n).sy, dxfElem(n).ex, dxfElem(n).ey)
+                    allLen = calc.LengthL(dxfElem(n).sx, dxfElem(n).sy, dxfElem(n).ex, dxfElem(n).ey)
                 Case 2
                     sa = dxfElem(n).sa
-                    allLen = calc.LenghtARC(dxfElem(n).sa, dxfElem(n).ea, dxfElem(n).ra)
+                    allLen = calc.LengthARC(dxfElem(n).sa, dxfElem(n).ea, dxfElem(n).ra)
                 Case 3
                     '円は 0 度から一周
                     sa = 0
-                    allLen = calc.LenghtARC(0, pi * 2, dxfElem(n).ra)
+                    allLen = calc.LengthARC(0, pi * 2, dxfElem(n).ra)
                 Case Else
                     Exit Sub
             End Select
@@ -73,7 +73,7 @@ Module writeElm
             Else
                 x0 = dxfElem(b).sx : y0 = dxfElem(b).sy : x1 = dxfElem(b).ex : y1 = dxfElem(b).ey
             End If
-            allLen = calc.LenghtL(x0, y0, x1, y1)
+            allLen = calc.LengthL(x0, y0, x1, y1)
             dx = (x1 - x0) / allLen
             dy = (y1 - y0) / allLen
             '両端要素との交点（基準線上の距離、基準線の中に収める）
@@ -146,7 +146,7 @@ Module writeElm
             Dim lx As Double = dxfElem(m).ex - dxfElem(m).sx
             Dim ly As Double = dxfElem(m).ey - dxfElem(m).sy
             Dim de As Double = dx * ly - dy * lx
-            If Math.Abs(de) <= 0.000000001 * calc.LenghtL(0, 0, lx, ly) Then Return Double.NaN
+            If Math.Abs(de) <= 0.000000001 * calc.LengthL(0, 0, lx, ly) Then Return Double.NaN
             Return ((dxfElem(m).sx - x0) * ly - (dxfElem(m).sy - y0) * lx) / de
         End Function
 

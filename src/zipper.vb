@@ -14,7 +14,7 @@ Public Class zipper
 
     Private Sub zipper_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '×で閉じたときも取消
-        proccesDoFlg = False
+        processDoFlg = False
         TextBox1.Text = GetSetting(regName, "zipper", "count")
         TextBox2.Text = GetSetting(regName, "zipper", "width")
     End Sub
@@ -28,12 +28,12 @@ Public Class zipper
         End If
         SaveSetting(regName, "zipper", "count", TextBox1.Text)
         SaveSetting(regName, "zipper", "width", TextBox2.Text)
-        proccesDoFlg = True
+        processDoFlg = True
         Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        proccesDoFlg = False
+        processDoFlg = False
         Me.Close()
     End Sub
 End Class

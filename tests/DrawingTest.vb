@@ -151,9 +151,9 @@ Public Class DrawingTest
         f.MenuItem7.PerformClick()
         Dim x = (grElm(6).sx + grElm(6).ex) / 2, y = grElm(6).sy
         mouse(f, "Down", x, y + 2)
-        Assert.Equal({1S, 1S, 1S}, {dxfElem(6).sc, proccesFlg, zipMode})
+        Assert.Equal({1S, 1S, 1S}, {dxfElem(6).sc, processFlg, zipMode})
         f.MenuItem20.PerformClick()
-        Assert.Equal({0S, 0S}, {proccesFlg, zipMode})
+        Assert.Equal({0S, 0S}, {processFlg, zipMode})
         Assert.Equal("作業を選択してください", f.StatusBar1.Text)
         mouse(f, "Down", x, y + 2)
         Assert.All(dxfElem.Take(ec), Sub(d) Assert.Equal(0S, d.sc))
@@ -220,7 +220,7 @@ Public Class DrawingTest
         ec = 0 : le = 0 : dxfElem = Nothing
         File.WriteAllText(Path.Combine(Path.GetTempPath(), "i3-test.txt"), "not a drawing" & vbCrLf & "0" & vbCrLf)
         m.readDxf(Path.Combine(Path.GetTempPath(), "i3-test.txt"))
-        m.zeroModi() : m.calcRaito()
+        m.zeroModi() : m.calcRatio()
         Assert.Equal(0, ec) : Assert.Empty(regrElm)
         Assert.Equal(-1, gr.elmSearch(10, 10))
         ratio = 2
@@ -229,7 +229,7 @@ Public Class DrawingTest
         dxfElem(ec) = dxfElem(0) : dxfElem(ec).gr = 1 : ec += 1
         m.zeroModi()
         Assert.Equal(ec, regrElm.Length)
-        m.calcRaito()
+        m.calcRatio()
         Dim cx = regrElm(2).rx + regrElm(2).rw / 2, cy = regrElm(2).ry + regrElm(2).rh / 2, r = regrElm(2).rw / 2
         Dim x150 = cx - r * Math.Cos(pi / 6), y150 = cy - r / 2
         Assert.Equal(2, gr.elmSearch(x150, y150))

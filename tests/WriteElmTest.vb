@@ -21,7 +21,7 @@ Public Class WriteElmTest
     End Function
 
     Private Shared Sub setDrawing(ParamArray els() As dxfData)
-        dxfElem = els : ec = els.Length : grCounter = 0 : zipMode = 0 : proccesFlg = 0
+        dxfElem = els : ec = els.Length : grCounter = 0 : zipMode = 0 : processFlg = 0
         ReDim grElm(ec - 1) : ReDim regrElm(ec - 1)
     End Sub
 
@@ -56,7 +56,7 @@ Public Class WriteElmTest
     <Fact>
     Public Sub MisFromForm1CutsLineAndSavesPieces()
         setDrawing(lin(0, 0, 100, 0), lin(0, 10, 100, 10))
-        proccesFlg = 2
+        processFlg = 2
         fill(Of misLead)("10", "5")
         callF("lineOperate", CShort(0), False)
         Dim p = pieces()
@@ -172,20 +172,20 @@ Public Class WriteElmTest
     Public Sub DialogsRefuseBadValuesAndCancelLeavesDrawing()
         Dim caps As New List(Of String)
         setDrawing(lin(0, 0, 100, 0), lin(20, -10, 20, 10), lin(70, 10, 70, -10))
-        proccesFlg = 2
+        processFlg = 2
         refuseThenCancel(Of misLead)("", "5", caps)
         callF("lineOperate", CShort(0), False)
-        proccesFlg = 4
+        processFlg = 4
         fill(Of misLead)("1", "1", "btnCancel")
         callF("makeTombo")
         '分割数は 1 以上の整数
-        proccesFlg = 1 : zipMode = 2 : zipElm.baseElm = 0 : zipElm.fstLine = 1
+        processFlg = 1 : zipMode = 2 : zipElm.baseElm = 0 : zipElm.fstLine = 1
         refuseThenCancel(Of zipper)("2.5", "4", caps)
         callF("lineOperate", CShort(2), False)
         Assert.Equal({"入力エラー", "入力エラー"}, caps)
         Assert.Equal(3, ec)
         Assert.Equal(0, grCounter)
         Assert.All(dxfElem, Sub(x) Assert.Equal(0, x.gr + x.sc))
-        Assert.Equal(0, proccesFlg)
+        Assert.Equal(0, processFlg)
     End Sub
 End Class
