@@ -45,7 +45,6 @@ Public Class Form1
     ''' </summary>
     Private shiftPos As shiftPosElm
 
-    '変更・追加
     Private objMainRead As New mainRead.clsMainRead
 
     Public Sub New()
@@ -549,26 +548,26 @@ Public Class Form1
 
     End Sub
     Private Sub saveHpFile()
-        Dim OpenFileDialog1 As New System.Windows.Forms.SaveFileDialog
+        Dim SaveFileDialog1 As New System.Windows.Forms.SaveFileDialog
         Dim strFilePath As String
         Dim outName As String = GetSetting(regName, "Path", "outName")
         Dim myFiler As New fileOperate.clsFileOperate
         Dim fileClass As New fileOperate.clsFileOperate
 
         If outName = "" Then
-            OpenFileDialog1.InitialDirectory = _
+            SaveFileDialog1.InitialDirectory = _
                 FolderName(7, AddressOf fileClass.IndexFld) '最初に表示されるフォルダ
         Else
-            OpenFileDialog1.InitialDirectory = outName
+            SaveFileDialog1.InitialDirectory = outName
         End If
 
-        OpenFileDialog1.Filter = _
+        SaveFileDialog1.Filter = _
            "DXF files (*.dxf)|*.dxf|All files (*.*)|*.*"
 
-        OpenFileDialog1.FilterIndex = 1
-        OpenFileDialog1.RestoreDirectory = True
-        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            strFilePath = OpenFileDialog1.FileName
+        SaveFileDialog1.FilterIndex = 1
+        SaveFileDialog1.RestoreDirectory = True
+        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+            strFilePath = SaveFileDialog1.FileName
         End If
 
 
@@ -578,7 +577,7 @@ Public Class Form1
         StatusBar1.Text = "作業を選択してください"
     End Sub
     Private Sub saveFile()
-        Dim OpenFileDialog1 As New System.Windows.Forms.SaveFileDialog
+        Dim SaveFileDialog1 As New System.Windows.Forms.SaveFileDialog
         Dim strFilePath As String
         Dim outName As String = GetSetting(regName, "Path", "outName")
 
@@ -586,19 +585,19 @@ Public Class Form1
         Dim fileClass As New fileOperate.clsFileOperate
 
         If outName = "" Then
-            OpenFileDialog1.InitialDirectory = _
+            SaveFileDialog1.InitialDirectory = _
                 FolderName(7, AddressOf fileClass.IndexFld) '最初に表示されるフォルダ
         Else
-            OpenFileDialog1.InitialDirectory = outName
+            SaveFileDialog1.InitialDirectory = outName
         End If
 
-        OpenFileDialog1.Filter = _
+        SaveFileDialog1.Filter = _
            "DXF files (*.dxf)|*.dxf|All files (*.*)|*.*"
 
-        OpenFileDialog1.FilterIndex = 1
-        OpenFileDialog1.RestoreDirectory = True
-        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-            strFilePath = OpenFileDialog1.FileName
+        SaveFileDialog1.FilterIndex = 1
+        SaveFileDialog1.RestoreDirectory = True
+        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+            strFilePath = SaveFileDialog1.FileName
         End If
 
 
