@@ -74,8 +74,6 @@ Module jw
                             End If
                             sa = ((sa Mod 360 + 360) Mod 360) * pi / 180
                             ea = ((ea Mod 360 + 360) Mod 360) * pi / 180
-                            '0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
-                            If sa > ea Then sa -= pi * 2
                             reader.setArc(elm, Val(w(1)), Val(w(2)), Val(w(3)), sa, ea)
                         Else
                             reader.setCircle(elm, Val(w(1)), Val(w(2)), Val(w(3)))

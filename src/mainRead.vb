@@ -128,10 +128,9 @@ Module mainRead
                 Case "LINE"
                     setLine(elm, vx(0), vy(0), x2, y2)
                 Case "ARC"
-                    'ファイルは度、dxfElem はラジアン。0 度をまたぐ弧は開始角を負にする
+                    'ファイルは度、dxfElem はラジアン
                     a1 = a1 * pi / 180
                     a2 = a2 * pi / 180
-                    If a1 > a2 Then a1 -= pi * 2
                     setArc(elm, vx(0), vy(0), r, a1, a2)
                 Case "CIRCLE"
                     setCircle(elm, vx(0), vy(0), r)
@@ -183,8 +182,9 @@ Module mainRead
             addElm(elm)
         End Sub
 
-        '弧：反時計回りに sa から ea、始点は sa、終点は ea の位置
+        '弧：反時計回りに sa から ea、始点は sa、終点は ea の位置。0 度をまたぐ弧は開始角を負にする（rectangSearchA の約束）
         Friend Sub setArc(ByVal elm As dxfData, ByVal cx As Double, ByVal cy As Double, ByVal ra As Double, ByVal sa As Double, ByVal ea As Double)
+            If sa > ea Then sa -= pi * 2
             elm.fi = 2
             elm.cx = cx
             elm.cy = cy
