@@ -493,8 +493,6 @@ Public Class Form1
         Dim fileClass As New fileOperate.clsFileOperate
         Dim inputName As String = GetSetting(regName, "Path", "inputName")
         Dim myFiler As New fileOperate.clsFileOperate
-        Dim lineCount As Short = 0
-        Dim ComponentCalc As New commonCalc.clsCommonCalc
 
         ' The last folder is kept in the registry. When none is stored, the folder from
         ' FolderName(7, ...) is used.
@@ -513,7 +511,6 @@ Public Class Form1
             strFilePath = OpenFileDialog1.FileName
 
         End If
-        lineCount = ComponentCalc.lineCount(strFilePath)
         Dim CallRead As New mainRead.clsMainRead
         picData.hi = PictureBox1.Height
         picData.wi = PictureBox1.Width
